@@ -34,4 +34,28 @@ Partial Public Class frmDBComparison
         End Try
     End Function
 
+    ''' <summary>
+    ''' Lists the SQL Servers found on the network in a table named SQLServerEnumeration. Where the
+    ''' network can not be browsed the list stays empty, and a server name is typed instead.
+    ''' </summary>
+    Private Function GetSQLServerInstancesAvailable() As DataTable
+        Dim dtSQLServers As DataTable
+        Try
+            dtSQLServers = SqlDataSourceEnumerator.Instance.GetDataSources()
+        Catch ex As NotImplementedException
+            dtSQLServers = New DataTable
+            dtSQLServers.Columns.Add("ServerName")
+        End Try
+        dtSQLServers.TableName = "SQLServerEnumeration"
+        Return dtSQLServers
+    End Function
+
+    ''' <summary>
+    ''' Shows the server names of the SQLServerEnumeration table in the combo's list.
+    ''' </summary>
+    Private Sub SetSQLServerEnumerationCombo(ByVal cboSQLServer As UltraCombo)
+        cboSQLServer.DisplayMember = "ServerName"
+        cboSQLServer.ValueMember = "ServerName"
+    End Sub
+
 End Class

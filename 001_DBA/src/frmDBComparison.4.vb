@@ -282,7 +282,7 @@ Partial Public Class frmDBComparison
                 datLastComparisonStarted = Now()
                 lblLastComparisonTime.Text = "Started : " & Format(datLastComparisonStarted, "dd-MMM-yy hh:mm:ss")
                 btnCompare.Text = "&Stop"
-                blnStopComparison = False
+                objDBComparison.blnStopComparison = False
                 Application.DoEvents()
 
                 ' strFunctionName names the current stage, so the error box in the handler is
@@ -292,22 +292,22 @@ Partial Public Class frmDBComparison
                 dsDBObjects.Tables.Clear()
                 grdDBObjects.DataSource = Nothing
 
-                strFunctionName = "Fectching " & cboDatabaseName1.Text & " on " & Me(DB.Source).SqlServerInstance
+                strFunctionName = "Fectching " & cboDatabaseName1.Text & " on " & GetConnectionString(DB.Source).SqlServerInstance
                 StatusLabel.Text = strFunctionName
                 ' With database "Sales" this gives "Sales1". The same key is passed to
                 ' FillDBObjects and FillComparisonTable and is used as the first grid group key.
                 strDBName1 = "" & cboDatabaseName1.Text & "1"
-                objDBComparison.FillDBObjects(Me(DB.Source), dsDBObjects, strDBName1, "1", "1")
+                objDBComparison.FillDBObjects(GetConnectionString(DB.Source), dsDBObjects, strDBName1, "1", "1")
                 Application.DoEvents()
 
-                strFunctionName = "Fectching " & cboDatabaseName2.Text & " on " & Me(DB.Target).SqlServerInstance
+                strFunctionName = "Fectching " & cboDatabaseName2.Text & " on " & GetConnectionString(DB.Target).SqlServerInstance
                 StatusLabel.Text = strFunctionName
                 strDBName2 = "" & cboDatabaseName2.Text & "2"
-                objDBComparison.FillDBObjects(Me(DB.Target), dsDBObjects, strDBName2, "2", "2")
+                objDBComparison.FillDBObjects(GetConnectionString(DB.Target), dsDBObjects, strDBName2, "2", "2")
                 Application.DoEvents()
 
-                objDBComparison.objFirstDBConnectionString = Me(DB.Source)
-                objDBComparison.objSecondDBConnectionString = Me(DB.Target)
+                objDBComparison.objFirstDBConnectionString = GetConnectionString(DB.Source)
+                objDBComparison.objSecondDBConnectionString = GetConnectionString(DB.Target)
 
                 strFunctionName = "Comparing databases objects ..."
                 StatusLabel.Text = strFunctionName
@@ -333,8 +333,8 @@ Partial Public Class frmDBComparison
                 StatusLabel.Text = "Comparison completed"
             Else
                 ' A second click can only arrive during a running comparison, through one of the
-                ' DoEvents calls. Here it does nothing more than set blnStopComparison.
-                blnStopComparison = True
+                ' DoEvents calls. It ends the comparison's fill loop, and the rows merged so far are shown.
+                objDBComparison.blnStopComparison = True
             End If
 
         Catch ex As Exception

@@ -78,14 +78,7 @@ Partial Public Class frmDBComparison
             ' Fills the Source and Target properties read below. Passwords are neither saved nor
             ' restored; they are read from the text boxes each time a connection is built.
             LoadSetting()
-
-            cboSQLServerName1.Text = SourceSQLServerInstance
-            txtUserName1.Text = SourceSQLServerUserName
-            cboDatabaseName1.Text = SourceSQLServerDatabase
-
-            cboSQLServerName2.Text = TargetSQLServerInstance
-            txtUserName2.Text = TargetSQLServerUserName
-            cboDatabaseName2.Text = TargetSQLServerDatabase
+            ShowSavedConnections()
 
             chkTables.Checked = ShowUserTables
             chkSystemTables.Checked = ShowSystemTables
@@ -114,6 +107,16 @@ Partial Public Class frmDBComparison
         Catch ex As Exception
             MessageBox.Show(ex.Message)
         End Try
+    End Sub
+
+    Private Sub ShowSavedConnections()
+        cboSQLServerName1.Text = SourceSQLServerInstance
+        txtUserName1.Text = SourceSQLServerUserName
+        cboDatabaseName1.Text = SourceSQLServerDatabase
+
+        cboSQLServerName2.Text = TargetSQLServerInstance
+        txtUserName2.Text = TargetSQLServerUserName
+        cboDatabaseName2.Text = TargetSQLServerDatabase
     End Sub
 
     Private Sub SaveSetting()
@@ -285,10 +288,10 @@ Partial Public Class frmDBComparison
                 dsDBObjects.Tables.Remove(strDBObjectsForComparisonTableName)
             End If
 
-            ' Only names are needed to pair objects, so the lighter NameOnly detail is requested.
-            objDBComparison.FillDBObjects(GetConnectionString(DB.Source), dsDBObjects, strDBObjectsTableName1, String.Empty, String.Empty, DatabaseComparison.enuObjectsDetail.NameOnly)
+            ' Only names are needed to pair objects, so the lighter ObjectNames detail is requested.
+            objDBComparison.FillDBObjects(GetConnectionString(DB.Source), dsDBObjects, strDBObjectsTableName1, String.Empty, String.Empty, DatabaseComparison.enuObjectsDetail.ObjectNames)
 
-            objDBComparison.FillDBObjects(GetConnectionString(DB.Target), dsDBObjects, strDBObjectsTableName2, String.Empty, String.Empty, DatabaseComparison.enuObjectsDetail.NameOnly)
+            objDBComparison.FillDBObjects(GetConnectionString(DB.Target), dsDBObjects, strDBObjectsTableName2, String.Empty, String.Empty, DatabaseComparison.enuObjectsDetail.ObjectNames)
 
 #If DEBUG Then
             MessageBox.Show(dsDBObjects.Tables(strDBObjectsTableName1).Rows.Count.ToString)
@@ -493,8 +496,11 @@ Partial Public Class frmDBComparison
 
 
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
-        ' Modal, so this form waits until the connections manager is closed.
+        ' Modal, so this form waits until the connections manager is closed. The manager opens on
+        ' the connections saved from this form and hands back those it saved.
+        SaveSetting()
         Connections_Manager_Form.ShowDialog()
+        ShowSavedConnections()
     End Sub
 
     Private Sub btnSaveComparison_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSaveComparison.Click

@@ -6,11 +6,6 @@ Partial Public Class frmDBComparison
 
 #End Region
 
-    Private Enum DB
-        Source
-        Target
-    End Enum
-
     Private Enum enuObjectsFilter
         All
         FullMatched
@@ -55,9 +50,8 @@ Partial Public Class frmDBComparison
             objScripts.EmbedLineBetweenScripts = Me.txtEmbedLine.Text
             objScripts.ScriptPrefix = Me.txtScriptPrefix.Text
             objScripts.ScriptPostfix = Me.txtScriptPostfix.Text
-            ' The source database name is read from the grid's active row. With no active row this
-            ' throws, and the Catch shows the error.
-            Me.TextBox1.Text = objScripts.GenerateScript(Me.chkVerifyBeforeCreatingObject.Checked, Me.dgSchemas.ActiveRow.Cells(Me.strDBsColumnName.ElementAt(DB.Source)).Value)
+            ' Procedure texts are read from the source database, as the source boxes name it now.
+            Me.TextBox1.Text = objScripts.GenerateScript(Me.chkVerifyBeforeCreatingObject.Checked, GetConnectionString(DB.Source))
             ' This is reached only when every step above succeeded.
             MessageBox.Show("Script generated successfully", "Operation complete", MessageBoxButtons.OK, MessageBoxIcon.Information)
         Catch ex As Exception

@@ -6,6 +6,21 @@ Partial Public Class frmDBComparison
     Private Const COLUMN_NAME_SELECTED As String = "Selected"
     Private Const COLUMN_NAME_SOURCE As String = "Source"
     Private Const COLUMN_NAME_TARGET As String = "Target"
+    ' Field names of the comparison tables, as the library names them
+    Private Const COLUMN_NAME_OBJECTID As String = DatabaseComparison.COLUMN_NAME_OBJECT_ID
+    Private Const COLUMN_NAME_OBJECTTYPE As String = DatabaseComparison.COLUMN_NAME_OBJECT_TYPE
+    Private Const COLUMN_NAME_TABLENAME As String = DatabaseComparison.COLUMN_NAME_TABLE
+    Private Const COLUMN_NAME_TEXT As String = DatabaseComparison.COLUMN_NAME_ACTUAL_TEXT
+    Private Const COLUMN_NAME_TEXTLENGTH As String = DatabaseComparison.COLUMN_NAME_ACTUAL_TEXT_LENGTH
+    Private Const COLUMN_NAME_RECORDCOUNT As String = DatabaseComparison.COLUMN_NAME_RECORD_COUNT
+    Private Const COLUMN_NAME_COLUMN_NAME As String = DatabaseComparison.COLUMN_NAME_FIELD
+    Private Const COLUMN_NAME_TYPE As String = DatabaseComparison.COLUMN_NAME_FIELD_TYPE
+    Private Const COLUMN_NAME_LENGTH As String = DatabaseComparison.COLUMN_NAME_FIELD_LENGTH
+    Private Const COLUMN_NAME_PRECISION As String = DatabaseComparison.COLUMN_NAME_FIELD_PRECISION
+    Private Const COLUMN_NAME_SCALE As String = DatabaseComparison.COLUMN_NAME_FIELD_SCALE
+    Private Const COLUMN_NAME_ISNULLABLE As String = DatabaseComparison.COLUMN_NAME_FIELD_ISNULLABLE
+    Private Const COLUMN_NAME_ISIDENTITY As String = DatabaseComparison.COLUMN_NAME_FIELD_ISIDENTITY
+    Private Const COLUMN_NAME_DESCRIPTION As String = DatabaseComparison.COLUMN_NAME_FIELD_DESCRIPTION
     Private UnMatchingCellForeColor As Color = Color.Red
     Private UnMatchingRowBackColor As Color = Color.Transparent
     Private ObjectTypeTableBackColor As Color = Color.AliceBlue
@@ -47,10 +62,6 @@ Partial Public Class frmDBComparison
     Dim datLastComparisonStarted As Date
     Dim datLastComparisonFinished As Date
     Dim datLastComparisonTime As TimeSpan
-    ''' <summary>
-    ''' Starts False so a newly opened form is not already in the stopped state.
-    ''' </summary>
-    Dim blnStopComparison As Boolean = False
 
 
 #Region "Windows Designe generated code"

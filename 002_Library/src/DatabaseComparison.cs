@@ -60,7 +60,7 @@ namespace Library
         private int intCurrentTaskNo = 0;
         private double PercentComplete = 0;
         private string strComparisonTableName = "Comparison";
-        private bool blnStopComparison = false;
+        public bool blnStopComparison = false;
 
         // Object Options
         public bool FillUserTables = true;

@@ -1,0 +1,125 @@
+using System;
+using System.Data;
+using System.Linq;
+using Xunit;
+
+namespace Library.Tests
+{
+    // sql/source.sql and sql/target.sql made the databases; the SQL Server stand-in answers on localhost as
+    // SQL Server 2005 (sys. views) and on localhost,1434 as SQL Server 2000 (sysobjects).
+    internal static class Databases
+    {
+        public const string NEW_CATALOG = "localhost";
+        public const string OLD_CATALOG = "localhost,1434";
+
+        public static ConnectionString Connection(string strDatabase, string strServer = NEW_CATALOG)
+        {
+            ConnectionString cn = new ConnectionString();
+            cn.SqlServerInstance = strServer;
+            cn.DatabaseName = strDatabase;
+            cn.UserName = "dba";
+            cn.Password = "dba";
+            return cn;
+        }
+
+        public static DataRow Row(DataTable dt, string strFilter)
+        {
+            return dt.Select(strFilter).Single();
+        }
+
+        // Objects of the source database, one row each
+        public static DataTable SourceObjects()
+        {
+            DatabaseComparison objDBComparison = new DatabaseComparison();
+            objDBComparison.ShowFieldName = objDBComparison.ShowFieldType = objDBComparison.ShowFieldIsNull = false;
+            objDBComparison.ShowFieldIsIdentity = objDBComparison.ShowFieldLength = objDBComparison.ShowFieldDescription = false;
+            DataSet ds = new DataSet();
+            objDBComparison.FillDBObjects(Connection("dba_test_source"), ds, "Source", "1", "1");
+            return ds.Tables["Source"];
+        }
+
+        public static string SourceObjectID(string strName)
+        {
+            return Row(SourceObjects(), "[1Table1] = '" + strName + "'")["1ObjectID1"].ToString();
+        }
+    }
+
+    public class FillDBObjectsTests
+    {
+        [Theory]
+        [InlineData(Databases.NEW_CATALOG, "sys.objects", null)]
+        [InlineData(Databases.OLD_CATALOG, "sysobjects", "K")]
+        public void ReadsObjectsAndColumnsFromEitherCatalog(string strServer, string strCatalog, string strKeyType)
+        {
+            DataSet ds = new DataSet();
+            string strSQL = new DatabaseComparison().FillDBObjects(Databases.Connection("dba_test_source", strServer), ds, "Source", "1", "1");
+            DataTable dt = ds.Tables["Source"];
+
+            Assert.Contains(strCatalog, strSQL);
+            DataRow drName = Databases.Row(dt, "[1Table1] = 'customers' AND [1Column1] = 'name'");
+            Assert.Equal("U", drName["1ObjectType1"]);
+            Assert.Equal("varchar", drName["1Type1"]);
+            Assert.Equal(50, Convert.ToInt32(drName["1Length1"]));
+            Assert.Equal(false, drName["1IsNullable1"]);
+            Assert.Equal(false, drName["1IsIdentity1"]);
+            Assert.Equal("Customer name", drName["1Description1"]);
+            DataRow drBalance = Databases.Row(dt, "[1Table1] = 'customers' AND [1Column1] = 'balance'");
+            Assert.Equal("decimal", drBalance["1Type1"]);
+            Assert.Equal(new[] { 10, 2 }, new[] { Convert.ToInt32(drBalance["1Precision1"]), Convert.ToInt32(drBalance["1Scale1"]) });
+            Assert.Equal(true, Databases.Row(dt, "[1Table1] = 'customers' AND [1Column1] = 'id'")["1IsIdentity1"]);
+            Assert.Equal(true, Databases.Row(dt, "[1Table1] = 'orders' AND [1Column1] = 'order_id'")["1IsIdentity1"]);
+            Assert.Equal("V", Databases.Row(dt, "[1Table1] = 'rich_customers' AND [1Column1] = 'name'")["1ObjectType1"]);
+            Assert.Equal("FN", Databases.Row(dt, "[1Table1] = 'order_total'")["1ObjectType1"]);
+            Assert.Equal("P", Databases.Row(dt, "[1Table1] = 'clear_orders'")["1ObjectType1"]);
+            // The options ask for type K, which only the old catalog gives primary keys
+            Assert.Equal(strKeyType, dt.Select("[1Table1] = 'customers_pkey'").Select(dr => dr["1ObjectType1"]).SingleOrDefault());
+
+            // Names come in the order that FillComparisonTable's merge compares them: lowered
+            string[] Names = dt.Rows.Cast<DataRow>().Select(dr => dr["1Table1"].ToString()).Distinct().ToArray();
+            Assert.Equal(Names.OrderBy(strName => strName.ToLower(), StringComparer.CurrentCulture), Names);
+        }
+
+        [Fact]
+        public void OptionsChooseObjectTypesAndFields()
+        {
+            DatabaseComparison objDBComparison = new DatabaseComparison();
+            objDBComparison.FillStoredProcedures = objDBComparison.FillFunctions = objDBComparison.FillViews = false;
+            objDBComparison.FillTriggers = objDBComparison.FillConstraints = objDBComparison.FillSystemTables = false;
+            objDBComparison.ShowFieldName = objDBComparison.ShowFieldType = objDBComparison.ShowFieldIsNull = false;
+            objDBComparison.ShowFieldIsIdentity = objDBComparison.ShowFieldLength = objDBComparison.ShowFieldDescription = false;
+            DataSet ds = new DataSet();
+
+            objDBComparison.FillDBObjects(Databases.Connection("dba_test_source"), ds, "Tables", "1", "1");
+            objDBComparison.FillDBObjects(Databases.Connection("dba_test_source"), ds, "Names", "", "", DatabaseComparison.enuObjectsDetail.ObjectNames);
+
+            Assert.Equal(new[] { "customers", "only_in_source", "orders", "Products" },
+                         ds.Tables["Tables"].Rows.Cast<DataRow>().Select(dr => dr["1Table1"]));
+            Assert.False(ds.Tables["Tables"].Columns.Contains("1Column1"));
+            Assert.True(ds.Tables["Tables"].Columns.Contains("1RecordCount1"));
+            Assert.Equal(new[] { "Table" }, ds.Tables["Names"].Columns.Cast<DataColumn>().Select(dc => dc.ColumnName));
+            Assert.Equal(4, ds.Tables["Names"].Rows.Count);
+        }
+    }
+
+    public class DatabaseTests
+    {
+        [Fact]
+        public void CountsTheRowsOfTablesOnly()
+        {
+            ConnectionString cn = Databases.Connection("dba_test_source");
+
+            Assert.Equal(3, Database.GetRecordCount("customers", "1customers1", cn));
+            Assert.Equal(0, Database.GetRecordCount("Products", "1Products1", cn));
+            Assert.Equal(0, Database.GetRecordCount("rich_customers", "1rich_customers1", cn));
+        }
+
+        [Fact]
+        public void ReadsTheTextThatDefinesAnObject()
+        {
+            ConnectionString cn = Databases.Connection("dba_test_source");
+
+            Assert.Contains("1000", Database.GetActualText(Databases.SourceObjectID("rich_customers"), cn));
+            Assert.Equal("", Database.GetActualText(Databases.SourceObjectID("customers"), cn));
+        }
+    }
+}
