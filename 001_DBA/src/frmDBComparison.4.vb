@@ -254,6 +254,7 @@ Partial Public Class frmDBComparison
 
     Private Sub btnCompare_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCompare.Click
         Dim strFunctionName As String = String.Empty
+        Dim blnComparing As Boolean = False
 
         Try
             ' A comparison cannot start unless table-name comparison is checked.
@@ -278,9 +279,10 @@ Partial Public Class frmDBComparison
             ' The button caption doubles as the run state: "&Compare" starts a comparison and
             ' "&Stop" means one is running.
             If btnCompare.Text = "&Compare" Then
+                blnComparing = True
                 Me.Cursor = Cursors.WaitCursor
                 datLastComparisonStarted = Now()
-                lblLastComparisonTime.Text = "Started : " & Format(datLastComparisonStarted, "dd-MMM-yy hh:mm:ss")
+                lblLastComparisonTime.Text = "Started : " & Format(datLastComparisonStarted, "dd-MMM-yy HH:mm:ss")
                 btnCompare.Text = "&Stop"
                 objDBComparison.blnStopComparison = False
                 Application.DoEvents()
@@ -323,7 +325,7 @@ Partial Public Class frmDBComparison
                 ' appears as "1:5:3".
                 datLastComparisonTime = datLastComparisonFinished.Subtract(datLastComparisonStarted)
                 With lblLastComparisonTime
-                    .Text = .Text & vbCrLf & "Finished : " & Format(datLastComparisonFinished, "dd-MMM-yy hh:mm:ss")
+                    .Text = .Text & vbCrLf & "Finished : " & Format(datLastComparisonFinished, "dd-MMM-yy HH:mm:ss")
 
                     .Text = .Text & vbCrLf & "Consumed : " & _
                         datLastComparisonTime.Hours & ":" & _
@@ -340,10 +342,12 @@ Partial Public Class frmDBComparison
         Catch ex As Exception
             MessageBox.Show(ex.Message, strFunctionName, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
         Finally
-            Me.Cursor = Cursors.Arrow
-            ' This runs on every exit, including the early returns for invalid selections, so the
-            ' button is offered as Compare again afterwards.
-            btnCompare.Text = "&Compare"
+            ' Only the click that ran the comparison offers the button as Compare again; the stop
+            ' click leaves it as Stop until the comparison has ended.
+            If blnComparing Then
+                Me.Cursor = Cursors.Arrow
+                btnCompare.Text = "&Compare"
+            End If
         End Try
 
     End Sub
@@ -412,7 +416,9 @@ Partial Public Class frmDBComparison
 
     Private Sub blnExport_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles blnExport.Click
         Try
-            SaveFileDialog.ShowDialog(Me)
+            If SaveFileDialog.ShowDialog(Me) <> Windows.Forms.DialogResult.OK Then
+                Exit Sub
+            End If
             Library.ExportToExcel.SaveFile(Me.grdDBObjects, SaveFileDialog.FileName)
 
         Catch ex As Exception

@@ -310,6 +310,8 @@ Partial Public Class frmDBComparison
             End With
 
             dtResult = dsDBObjects.Tables(strDBObjectsForComparisonTableName)
+            ' Two empty lists give no rows at all.
+            fDBOjbectsNotFinished = dsDBObjects.Tables(strDBObjectsTableName1).Rows.Count + dsDBObjects.Tables(strDBObjectsTableName2).Rows.Count > 0
 
             ' Merges the two sorted name lists into one row per name. For example, source [a, c]
             ' and target [b, c] give three rows: (a, empty), (empty, b), (c, c).
@@ -506,7 +508,9 @@ Partial Public Class frmDBComparison
     Private Sub btnSaveComparison_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSaveComparison.Click
         Try
 
-            SaveFileDialog1.ShowDialog(Me)
+            If SaveFileDialog1.ShowDialog(Me) <> Windows.Forms.DialogResult.OK Then
+                Exit Sub
+            End If
 
             ' An empty file name means no file was chosen.
             If SaveFileDialog1.FileName <> String.Empty Then

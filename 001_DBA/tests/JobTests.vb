@@ -162,17 +162,22 @@ Public Class ComparisonTests
         Using frm As frmDBComparison = OpenComparison()
             Dim objDBComparison As Library.DatabaseComparison = CType(GetType(frmDBComparison).GetProperty("objDBComparison", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(frm, Nothing), Library.DatabaseComparison)
             Dim blnClicked As Boolean = False
+            Dim strAfterStop As String = Nothing
             AddHandler objDBComparison.ProgressChanged,
                 Sub(intCurrentTask, intTotalTasks)
                     If intCurrentTask = 2 AndAlso Not blnClicked Then
                         blnClicked = True
                         Assert.Equal("&Stop", frm.btnCompare.Text)
                         frm.btnCompare.PerformClick()
+                        strAfterStop = frm.btnCompare.Text
                     End If
                 End Sub
 
             Compare(frm)
             Assert.InRange(frm.grdDBObjects.Rows.Count, 1, 2)
+            ' The comparison still runs until the stop is seen, so a further click may not start another
+            Assert.Equal("&Stop", strAfterStop)
+            Assert.Equal("&Compare", frm.btnCompare.Text)
             Compare(frm)
             Assert.True(frm.grdDBObjects.Rows.Count > 10)
         End Using
@@ -240,6 +245,11 @@ Public Class ResultTests
                 Assert.Equal(frm.grdDBObjects.Rows.Count, frmLoaded.grdDBObjects.Rows.Count)
                 Assert.Equal(Color.Red, Row(frmLoaded, "customers", "name").Cells("2Length2").Appearance.ForeColor)
             End Using
+
+            ' Cancelling the dialog the next time writes nothing, not even to the file chosen before
+            IO.File.Delete(strFile)
+            Answering(Sub() frm.btnSaveComparison.PerformClick())
+            Assert.False(IO.File.Exists(strFile))
         End Using
     End Sub
 

@@ -173,7 +173,9 @@ namespace Library
                 String strQuery="SELECT  LEFT(CAST(SERVERPROPERTY('productversion') AS CHAR(1)),1)";
                 SqlCommand objCommand = new SqlCommand(strQuery, objConnection);
                 objConnection.Open();
-                if (objCommand.ExecuteScalar().ToString() == "9")
+                // "9" for SQL Server 2005; "1" for 2008 and later, whose major version has two digits
+                string strMajorVersion = objCommand.ExecuteScalar().ToString();
+                if (strMajorVersion == "9" || strMajorVersion == "1")
                 {
                     blnUserTable = true;
                 }
@@ -181,6 +183,7 @@ namespace Library
                 {
                     blnUserTable = false; 
                 }
+                objConnection.Close();
 
                 // Filling the object
 
@@ -252,7 +255,7 @@ namespace Library
 
                 if (ShowFieldType)
                 {
-                    strFieldNames += " Tp.[Name] As [" + strColumnNamePostfix + "Type" + strColumnNamePostfix + "],";
+                    strFieldNames += " Tp.[Name] As [" + strColumnNamePrefix + "Type" + strColumnNamePostfix + "],";
                     if (blnUserTable)
                     {
                         strFromClause += " Left Outer Join sys.Types Tp On C.User_Type_Id = Tp.User_Type_Id ";
@@ -274,7 +277,7 @@ namespace Library
                     {
                         strFieldNames += " CAST(C.[IsNullAble] AS BIT) As [";
                     }
-                    strFieldNames += strColumnNamePostfix + "IsNullable" + strColumnNamePostfix + "],";
+                    strFieldNames += strColumnNamePrefix + "IsNullable" + strColumnNamePostfix + "],";
                 }
 
                 if (ShowFieldIsIdentity)
@@ -288,7 +291,7 @@ namespace Library
                         strFieldNames += " CAST(ColumnProperty(C.[Id], C.[Name],'IsIdentity') AS BIT) As [";
                     }
                     
-                    strFieldNames += strColumnNamePostfix + "IsIdentity" + strColumnNamePostfix + "],";
+                    strFieldNames += strColumnNamePrefix + "IsIdentity" + strColumnNamePostfix + "],";
                 }
 
                 if (ShowFieldLength)
@@ -368,7 +371,7 @@ namespace Library
                     {
                         strSQLCommand += " From sysObjects T ";
                     }
-                    strSQLCommand += strObjectTypes + " Order By " + strOredrByName;
+                    strSQLCommand += strObjectTypes + " Order By T.[Name]";
                 }
 
                 SqlDataAdapter objSqlDataAdapter = new SqlDataAdapter(strSQLCommand, objConnectionString.ToString());
@@ -453,7 +456,7 @@ namespace Library
                 intCurrentTaskNo = 0;
                 ProgressChanged(intCurrentTaskNo, intTotalTasks);
                 
-                bool blnFilling = true;
+                bool blnFilling = intTotalTasks > 0;
                 int intFirstIndex = 0;
                 int intSecondIndex = 0;
                 while (blnFilling && !(blnStopComparison))
@@ -586,7 +589,7 @@ namespace Library
                         ProgressChanged(intCurrentTaskNo, intTotalTasks);
                     }
 
-                    PercentComplete = ((intFirstIndex + intSecondIndex) / (dsDBObjects.Tables[strTable1].Rows.Count + dsDBObjects.Tables[strTable2].Rows.Count)) * 100;
+                    PercentComplete = ((double)(intFirstIndex + intSecondIndex) / (dsDBObjects.Tables[strTable1].Rows.Count + dsDBObjects.Tables[strTable2].Rows.Count)) * 100;
 
                     dtComparison.Rows.Add(drComparisonData);
 

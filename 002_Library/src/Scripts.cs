@@ -31,7 +31,7 @@ namespace Library
 
         private string GetScriptSeperator()
         {
-            if (EmbedLineBetweenScripts.ToString().Length > 0)
+            if (!string.IsNullOrEmpty(EmbedLineBetweenScripts))
                 return ScriptPostfix + System.Environment.NewLine + EmbedLineBetweenScripts.ToString() + System.Environment.NewLine;
             else
                 return ScriptPostfix +System.Environment.NewLine;
@@ -97,6 +97,7 @@ namespace Library
                 FirstDBColumnNameIsIdentity = "1IsIdentity1";
                 SecondDBColumnNameIsIdentity = "2IsIdentity2";
                 strScript = ScriptPrefix;
+                _script = string.Empty;
 
                 for (int inti = 0; inti < DBObjects.Rows.Count; inti++)
                 {
@@ -175,12 +176,13 @@ namespace Library
                             if (_DBObjects.Rows[inti][FirstDBColumnNameColumnType].ToString().ToLower() == "varchar" ||
                                 _DBObjects.Rows[inti][FirstDBColumnNameColumnType].ToString().ToLower() == "char")
                             {
-                                strScript += " (" + _DBObjects.Rows[inti][FirstDBColumnNameLength].ToString() + ")";
+                                // -1 is the length of a (MAX) column
+                                strScript += " (" + (_DBObjects.Rows[inti][FirstDBColumnNameLength].ToString() == "-1" ? "MAX" : _DBObjects.Rows[inti][FirstDBColumnNameLength].ToString()) + ")";
                             }
                             else if (_DBObjects.Rows[inti][FirstDBColumnNameColumnType].ToString().ToLower() == "nvarchar" ||
                                 _DBObjects.Rows[inti][FirstDBColumnNameColumnType].ToString().ToLower() == "nchar")
                             {
-                                strScript += " (" + Convert.ToInt32(_DBObjects.Rows[inti][FirstDBColumnNameLength]) / 2 + ")"; 
+                                strScript += " (" + (Convert.ToInt32(_DBObjects.Rows[inti][FirstDBColumnNameLength]) == -1 ? "MAX" : (Convert.ToInt32(_DBObjects.Rows[inti][FirstDBColumnNameLength]) / 2).ToString()) + ")";
                             }
                             else if (_DBObjects.Rows[inti][FirstDBColumnNameColumnType].ToString().ToLower() == "decimal")
                             {
@@ -192,12 +194,14 @@ namespace Library
                                 strScript += " NULL";
                             else
                             {
-                                strScript = "Update [" + _DBObjects.Rows[inti][FirstDBColumnNameTable].ToString() + "] SET [" + 
-                                            _DBObjects.Rows[inti][FirstDBColumnNameColumn].ToString()
-                                            +"]=0 WHERE [" + _DBObjects.Rows[inti][FirstDBColumnNameColumn].ToString()
-                                            + "] IS NULL"
-                                            + GetScriptSeperator()
-                                            + strScript;
+                                // Only a column that the target holds already can be updated
+                                if (!bolIsAdded && !bolIsAltered)
+                                    strScript = "Update [" + _DBObjects.Rows[inti][FirstDBColumnNameTable].ToString() + "] SET [" + 
+                                                _DBObjects.Rows[inti][FirstDBColumnNameColumn].ToString()
+                                                +"]=0 WHERE [" + _DBObjects.Rows[inti][FirstDBColumnNameColumn].ToString()
+                                                + "] IS NULL"
+                                                + GetScriptSeperator()
+                                                + strScript;
                                 strScript += " NOT NULL";
                             }
 
@@ -225,7 +229,7 @@ namespace Library
                             if (!bolColumnAdded)
                                 _script = _script + strScript + GetScriptSeperator(); 
                         }
-                        else if (strPreviousObjectType == "P")
+                        else if (strPreviousObjectType == "P" && strScript != ScriptPrefix)
                         {
                             _script = _script + strScript + GetScriptSeperator();
                         }
@@ -236,8 +240,7 @@ namespace Library
             }
             catch (Exception ex)
             {
-                MessageBox.Show(ex.Message);
-                return _script;
+                throw ex;
             }
         }
 

@@ -126,11 +126,12 @@ namespace Library.Tests
             Add(dt, new object[] { 1, "t_new", "U", "a", "int", 4, 10, 0, false, true, "" }, null);
             Add(dt, new object[] { 1, "t_new", "U", "b", "nvarchar", 20, 0, 0, true, false, "" }, null);
             Add(dt, new object[] { 1, "t_new", "U", "c", "decimal", 9, 9, 2, true, false, "" }, null);
+            Add(dt, new object[] { 1, "t_new", "U", "d", "varchar", -1, 0, 0, true, false, "" }, null);
+            Add(dt, new object[] { 1, "t_new", "U", "e", "nvarchar", -1, 0, 0, true, false, "" }, null);
 
             string strSeparator = "GO" + NL + "--" + NL;
-            Assert.Equal("Update [t_new] SET [a]=0 WHERE [a] IS NULL" + strSeparator
-                         + "/*p*/IF NOT EXISTS (SELECT * FROM dbo.sysobjects WHERE id = OBJECT_ID(N'[t_new]') AND OBJECTPROPERTY(id, N'IsUserTable') = 1) "
-                         + "CREATE TABLE [t_new] ([a] int NOT NULL IDENTITY, [b] nvarchar (10) NULL, [c] decimal (9,2) NULL)" + strSeparator,
+            Assert.Equal("/*p*/IF NOT EXISTS (SELECT * FROM dbo.sysobjects WHERE id = OBJECT_ID(N'[t_new]') AND OBJECTPROPERTY(id, N'IsUserTable') = 1) "
+                         + "CREATE TABLE [t_new] ([a] int NOT NULL IDENTITY, [b] nvarchar (10) NULL, [c] decimal (9,2) NULL, [d] varchar (MAX) NULL, [e] nvarchar (MAX) NULL)" + strSeparator,
                          Generate(dt, true, "/*p*/", "GO", "--"));
         }
 
@@ -144,11 +145,16 @@ namespace Library.Tests
                     new object[] { 3, "customers", "U", "name", "varchar", 80, 0, 0, false, false, "" });
             Add(dt, new object[] { 2, "customers", "U", "notes", "char", 16, 0, 0, true, false, "" },
                     new object[] { 3, "customers", DBNull.Value, DBNull.Value, DBNull.Value, DBNull.Value, DBNull.Value, DBNull.Value, DBNull.Value, DBNull.Value, "" });
+            Add(dt, new object[] { 2, "customers", "U", "code", "int", 4, 10, 0, false, false, "" },
+                    new object[] { 3, "customers", DBNull.Value, DBNull.Value, DBNull.Value, DBNull.Value, DBNull.Value, DBNull.Value, DBNull.Value, DBNull.Value, "" });
 
-            Assert.Equal("Update [customers] SET [name]=0 WHERE [name] IS NULL" + NL
-                         + "ALTER TABLE [customers]  ALTER COLUMN [name] varchar (50) NOT NULL" + NL
-                         + "ALTER TABLE [customers]  ADD [notes] char (16) NULL" + NL,
-                         Generate(dt, false, "", "", ""));
+            string strExpected = "Update [customers] SET [name]=0 WHERE [name] IS NULL" + NL
+                                 + "ALTER TABLE [customers]  ALTER COLUMN [name] varchar (50) NOT NULL" + NL
+                                 + "ALTER TABLE [customers]  ADD [notes] char (16) NULL" + NL
+                                 + "ALTER TABLE [customers]  ADD [code] int NOT NULL" + NL;
+            Assert.Equal(strExpected, Generate(dt, false, "", "", ""));
+            // Prefix, postfix and embed line left unset read as empty
+            Assert.Equal(strExpected, Generate(dt, false, null, null, null));
         }
 
         [Fact]

@@ -1,16 +1,19 @@
 using System;
 using System.Data;
+using System.Data.SqlClient;
 using System.Linq;
 using Xunit;
 
 namespace Library.Tests
 {
     // sql/source.sql and sql/target.sql made the databases; the SQL Server stand-in answers on localhost as
-    // SQL Server 2005 (sys. views) and on localhost,1434 as SQL Server 2000 (sysobjects).
+    // SQL Server 2005 (sys. views), on localhost,1434 as SQL Server 2000 (sysobjects) and on localhost,1435 as
+    // SQL Server 2008 R2 (sys. views).
     internal static class Databases
     {
         public const string NEW_CATALOG = "localhost";
         public const string OLD_CATALOG = "localhost,1434";
+        public const string TWO_DIGIT_VERSION = "localhost,1435";
 
         public static ConnectionString Connection(string strDatabase, string strServer = NEW_CATALOG)
         {
@@ -20,6 +23,16 @@ namespace Library.Tests
             cn.UserName = "dba";
             cn.Password = "dba";
             return cn;
+        }
+
+        // Sessions on the source database: the stand-in holds a PostgreSQL session for each connection
+        public static int Sessions()
+        {
+            using (SqlConnection objConnection = new SqlConnection(Connection("dba_test_source").ToString()))
+            {
+                objConnection.Open();
+                return Convert.ToInt32(new SqlCommand("SELECT COUNT(*) FROM pg_stat_activity WHERE datname = 'dba_test_source'", objConnection).ExecuteScalar());
+            }
         }
 
         public static DataRow Row(DataTable dt, string strFilter)
@@ -49,6 +62,7 @@ namespace Library.Tests
         [Theory]
         [InlineData(Databases.NEW_CATALOG, "sys.objects", null)]
         [InlineData(Databases.OLD_CATALOG, "sysobjects", "K")]
+        [InlineData(Databases.TWO_DIGIT_VERSION, "sys.objects", null)]
         public void ReadsObjectsAndColumnsFromEitherCatalog(string strServer, string strCatalog, string strKeyType)
         {
             DataSet ds = new DataSet();
@@ -98,6 +112,26 @@ namespace Library.Tests
             Assert.True(ds.Tables["Tables"].Columns.Contains("1RecordCount1"));
             Assert.Equal(new[] { "Table" }, ds.Tables["Names"].Columns.Cast<DataColumn>().Select(dc => dc.ColumnName));
             Assert.Equal(4, ds.Tables["Names"].Rows.Count);
+
+            // With the default options too, one row an object
+            new DatabaseComparison().FillDBObjects(Databases.Connection("dba_test_source"), ds, "AllNames", "", "", DatabaseComparison.enuObjectsDetail.ObjectNames);
+            Assert.Single(ds.Tables["AllNames"].Select("[Table] = 'customers'"));
+        }
+
+        [Fact]
+        public void FillingGivesBackItsConnections()
+        {
+            DatabaseComparison objDBComparison = new DatabaseComparison();
+            objDBComparison.FillStoredProcedures = objDBComparison.FillFunctions = objDBComparison.FillViews = false;
+            objDBComparison.FillTriggers = objDBComparison.FillConstraints = objDBComparison.FillSystemTables = false;
+            DataSet ds = new DataSet();
+
+            int intSessions = Databases.Sessions();
+
+            for (int i = 0; i < 40; i++)
+                objDBComparison.FillDBObjects(Databases.Connection("dba_test_source", "127.0.0.1"), ds, "Names", "", "", DatabaseComparison.enuObjectsDetail.ObjectNames);
+            // A closed connection waits in the pool for the next fill; other tests may open a few meanwhile
+            Assert.True(Databases.Sessions() - intSessions < 10);
         }
     }
 
