@@ -3,7 +3,7 @@ Imports System.Xml
 Imports Infragistics.Win.UltraWinGrid
 
 ' One test a job of DBA, through its own forms. The comparisons read the test databases that
-' .ci/test makes from 002_Library/tests/sql, through the SQL Server stand-in.
+' .ci/test makes from Library/tests/sql, through the SQL Server stand-in.
 
 Public Class LauncherTests
 
