@@ -16,11 +16,11 @@ Partial Public Class frmDBComparison
     ''' </summary>
     Private Function GetFilteredView(ByVal enuFilter As enuObjectsFilter) As DataView
         Try
-            Dim strDataTypeAndlength As String = String.Empty
+            Dim strRowFilter As String = String.Empty
             Dim strDataTypeMismatchCondition As String
             Dim strLengthMismatchCondition As String
             Dim strIsNullableMismatchCondition As String
-            Dim strIsIdenityMismatchCondition As String
+            Dim strIsIdentityMismatchCondition As String
             Dim strRecordCountMismatchCon As String
             Dim strDescriptionMismatchCon As String
             Dim strActualTextMismatchCon As String
@@ -35,7 +35,7 @@ Partial Public Class frmDBComparison
             strDataTypeMismatchCondition = "([1Type1] <> [2Type2])"
             strLengthMismatchCondition = "([1Length1] <> [2Length2])"
             strIsNullableMismatchCondition = "([1IsNullable1] <> [2IsNullable2])"
-            strIsIdenityMismatchCondition = "([1IsIdentity1] <> [2IsIdentity2])"
+            strIsIdentityMismatchCondition = "([1IsIdentity1] <> [2IsIdentity2])"
             strRecordCountMismatchCon = "([1RecordCount1] <> [2RecordCount2])"
             strDescriptionMismatchCon = "([1Description1] <> [2Description2])"
             strActualTextMismatchCon = "([1Text1] <> [2Text2])"
@@ -56,82 +56,82 @@ Partial Public Class frmDBComparison
                     (enuFilter = enuObjectsFilter.NotMatched OrElse _
                      enuFilter = enuObjectsFilter.MissingTables OrElse _
                      enuFilter = enuObjectsFilter.FullMatched) Then
-                        strDataTypeAndlength = strDataTypeAndlength & " (" & strTable1Empty & " OR " & strTable2Empty & ") OR "
+                        strRowFilter = strRowFilter & " (" & strTable1Empty & " OR " & strTable2Empty & ") OR "
                     End If
                     If chkTableName.Enabled AndAlso chkTableName.Checked AndAlso _
                     (enuFilter = enuObjectsFilter.NotMatched OrElse _
                     enuFilter = enuObjectsFilter.MissingTablesSource) Then
-                        strDataTypeAndlength = strDataTypeAndlength & " (" & strTable1Empty & ") OR "
+                        strRowFilter = strRowFilter & " (" & strTable1Empty & ") OR "
                     End If
                     If chkTableName.Enabled AndAlso chkTableName.Checked AndAlso _
                     (enuFilter = enuObjectsFilter.NotMatched OrElse _
                     enuFilter = enuObjectsFilter.MissingTablesTarget) Then
-                        strDataTypeAndlength = strDataTypeAndlength & " (" & strTable2Empty & ") OR "
+                        strRowFilter = strRowFilter & " (" & strTable2Empty & ") OR "
                     End If
                     If chkFieldType.Enabled AndAlso chkFieldType.Checked AndAlso _
                     (enuFilter = enuObjectsFilter.NotMatched OrElse _
                      enuFilter = enuObjectsFilter.MismatchDataType OrElse _
                     enuFilter = enuObjectsFilter.FullMatched) _
                     Then
-                        strDataTypeAndlength = strDataTypeAndlength & " (" & strDataTypeMismatchCondition & ") OR "
+                        strRowFilter = strRowFilter & " (" & strDataTypeMismatchCondition & ") OR "
                     End If
                     If chkFieldLength.Enabled AndAlso chkFieldLength.Checked AndAlso _
                     (enuFilter = enuObjectsFilter.NotMatched OrElse _
                      enuFilter = enuObjectsFilter.MismatchLength OrElse _
                      enuFilter = enuObjectsFilter.FullMatched) Then
-                        strDataTypeAndlength = strDataTypeAndlength & " (" & strLengthMismatchCondition & ") OR "
+                        strRowFilter = strRowFilter & " (" & strLengthMismatchCondition & ") OR "
                     End If
                     If chkFieldIsNull.Enabled AndAlso chkFieldIsNull.Checked AndAlso _
                     (enuFilter = enuObjectsFilter.NotMatched OrElse _
                      enuFilter = enuObjectsFilter.MismatchIsNullable OrElse _
                      enuFilter = enuObjectsFilter.FullMatched) Then
-                        strDataTypeAndlength = strDataTypeAndlength & " (" & strIsNullableMismatchCondition & ") OR "
+                        strRowFilter = strRowFilter & " (" & strIsNullableMismatchCondition & ") OR "
                     End If
                     If chkFieldIsIdentity.Enabled AndAlso chkFieldIsIdentity.Checked AndAlso _
                   (enuFilter = enuObjectsFilter.NotMatched OrElse _
                    enuFilter = enuObjectsFilter.MismatchIsIdentity OrElse enuFilter = enuObjectsFilter.FullMatched) Then
-                        strDataTypeAndlength = strDataTypeAndlength & " (" & strIsIdenityMismatchCondition & ") OR "
+                        strRowFilter = strRowFilter & " (" & strIsIdentityMismatchCondition & ") OR "
                     End If
                     If chkFieldIsIdentity.Enabled AndAlso chkFieldIsIdentity.Checked AndAlso _
                   (enuFilter = enuObjectsFilter.NotMatched OrElse _
                    enuFilter = enuObjectsFilter.MismatchIsIdentity OrElse _
                    enuFilter = enuObjectsFilter.FullMatched) Then
-                        strDataTypeAndlength = strDataTypeAndlength & " (" & strIsIdenityMismatchCondition & ") OR "
+                        strRowFilter = strRowFilter & " (" & strIsIdentityMismatchCondition & ") OR "
                     End If
 
                     If chkFieldDescription.Enabled AndAlso chkFieldDescription.Checked AndAlso _
                     (enuFilter = enuObjectsFilter.NotMatched OrElse _
                      enuFilter = enuObjectsFilter.MismatchDescription OrElse _
                      enuFilter = enuObjectsFilter.FullMatched) Then
-                        strDataTypeAndlength = strDataTypeAndlength & " (" & strDescriptionMismatchCon & ") OR "
+                        strRowFilter = strRowFilter & " (" & strDescriptionMismatchCon & ") OR "
                     End If
                     If chkRecordCount.Enabled AndAlso chkRecordCount.Checked AndAlso _
                     (enuFilter = enuObjectsFilter.NotMatched OrElse _
                      enuFilter = enuObjectsFilter.MismatchRecordCount OrElse _
                      enuFilter = enuObjectsFilter.FullMatched) Then
-                        strDataTypeAndlength = strDataTypeAndlength & " (" & strRecordCountMismatchCon & ") OR "
+                        strRowFilter = strRowFilter & " (" & strRecordCountMismatchCon & ") OR "
                     End If
                     If chkActualText.Enabled AndAlso chkActualText.Checked AndAlso _
                     (enuFilter = enuObjectsFilter.NotMatched OrElse _
                      enuFilter = enuObjectsFilter.MismatchActualText OrElse _
                      enuFilter = enuObjectsFilter.FullMatched) Then
-                        strDataTypeAndlength = strDataTypeAndlength & " (" & strActualTextMismatchCon & ") OR "
+                        strRowFilter = strRowFilter & " (" & strActualTextMismatchCon & ") OR "
                     End If
                     If chkActualTextLength.Enabled AndAlso chkActualTextLength.Checked AndAlso _
                     (enuFilter = enuObjectsFilter.NotMatched OrElse _
                      enuFilter = enuObjectsFilter.MismatchActualTextLength OrElse _
                      enuFilter = enuObjectsFilter.FullMatched) Then
-                        strDataTypeAndlength = strDataTypeAndlength & " (" & strActualTextLengthMismatchCon & ") OR "
+                        strRowFilter = strRowFilter & " (" & strActualTextLengthMismatchCon & ") OR "
                     End If
                     ' Each appended term ends in ") OR ", so dropping the last three characters
                     ' removes the trailing "OR " and leaves a space. For example, " (A) OR  (B) OR
                     ' " becomes " (A) OR  (B) ". An empty string, meaning no term applied, is left
                     ' as it is, and the view then shows every row.
-                    If strDataTypeAndlength.Length > 2 Then strDataTypeAndlength = strDataTypeAndlength.Substring(0, strDataTypeAndlength.Length - 3)
+                    If strRowFilter.Length > 2 Then strRowFilter = strRowFilter.Substring(0, strRowFilter.Length - 3)
                     ' Negating the OR of all terms keeps only rows where none of the checked
                     ' comparisons differs and neither table name is missing.
-                    If enuFilter = enuObjectsFilter.FullMatched Then strDataTypeAndlength = " NOT (" & strDataTypeAndlength & ")"
-                    Debug.WriteLine("RowFilterExpression=" & strDataTypeAndlength)
+                    If enuFilter = enuObjectsFilter.FullMatched Then strRowFilter = " NOT (" & strRowFilter & ")"
+                    Debug.WriteLine("RowFilterExpression=" & strRowFilter)
             End Select
 
             ' This is the table's shared DefaultView, the same view a grid bound straight to the
@@ -139,7 +139,7 @@ Partial Public Class frmDBComparison
             ' table displays.
             dvwFiltered = dsDBObjects.Tables(strComparisonTableName).DefaultView
 
-            dvwFiltered.RowFilter = strDataTypeAndlength
+            dvwFiltered.RowFilter = strRowFilter
 
             Return dvwFiltered
 
@@ -267,7 +267,7 @@ Partial Public Class frmDBComparison
             ' fetched.
             If (optFilterMismatchDataType.Checked AndAlso optFilterMismatchDataType.Enabled = False) OrElse _
                (optFilterMismatchFieldDescription.Checked AndAlso optFilterMismatchFieldDescription.Enabled = False) OrElse _
-               (optFilterAcutalText.Checked AndAlso optFilterAcutalText.Enabled = False) OrElse _
+               (optFilterActualText.Checked AndAlso optFilterActualText.Enabled = False) OrElse _
                (optFilterMismatchIsIdentity.Checked AndAlso optFilterMismatchIsIdentity.Enabled = False) OrElse _
                (optFilterMismatchIsNull.Checked AndAlso optFilterMismatchIsNull.Enabled = False) OrElse _
                (optFilterMismatchLength.Checked AndAlso optFilterMismatchLength.Enabled = False) OrElse _
@@ -359,7 +359,7 @@ Partial Public Class frmDBComparison
             Select Case True
                 Case optNoFilter.Checked = True
                     grdDBObjects.DataSource = GetFilteredView(enuObjectsFilter.All)
-                Case optFitlerFullMatched.Checked = True
+                Case optFilterFullMatched.Checked = True
                     grdDBObjects.DataSource = GetFilteredView(enuObjectsFilter.FullMatched)
                 Case optFilterNotMatched.Checked = True
                     grdDBObjects.DataSource = GetFilteredView(enuObjectsFilter.NotMatched)
@@ -367,9 +367,9 @@ Partial Public Class frmDBComparison
                     grdDBObjects.DataSource = GetFilteredView(enuObjectsFilter.MismatchDescription)
                 Case optFilterMismatchRecordCount.Checked = True
                     grdDBObjects.DataSource = GetFilteredView(enuObjectsFilter.MismatchRecordCount)
-                Case optFilterAcutalText.Checked = True
+                Case optFilterActualText.Checked = True
                     grdDBObjects.DataSource = GetFilteredView(enuObjectsFilter.MismatchActualText)
-                Case optFilterAcutalTextLength.Checked = True
+                Case optFilterActualTextLength.Checked = True
                     grdDBObjects.DataSource = GetFilteredView(enuObjectsFilter.MismatchActualTextLength)
                 Case optFilterMissingTables.Checked = True
                     grdDBObjects.DataSource = GetFilteredView(enuObjectsFilter.MissingTables)
@@ -414,7 +414,7 @@ Partial Public Class frmDBComparison
         End Try
     End Sub
 
-    Private Sub blnExport_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles blnExport.Click
+    Private Sub btnExport_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnExport.Click
         Try
             If SaveFileDialog.ShowDialog(Me) <> Windows.Forms.DialogResult.OK Then
                 Exit Sub

@@ -17,11 +17,11 @@ Partial Class frmDBComparison
     Friend WithEvents lblPassword2 As System.Windows.Forms.Label
     Friend WithEvents txtUserName2 As System.Windows.Forms.TextBox
     Friend WithEvents lblUserName2 As System.Windows.Forms.Label
-    Friend WithEvents blnExport As System.Windows.Forms.Button
+    Friend WithEvents btnExport As System.Windows.Forms.Button
     Friend WithEvents SaveFileDialog As System.Windows.Forms.SaveFileDialog
     Friend WithEvents gbxSource As System.Windows.Forms.GroupBox
     Friend WithEvents gbxTarget As System.Windows.Forms.GroupBox
-    Friend WithEvents optFitlerFullMatched As System.Windows.Forms.RadioButton
+    Friend WithEvents optFilterFullMatched As System.Windows.Forms.RadioButton
     Friend WithEvents optFilterMissingTables As System.Windows.Forms.RadioButton
     Friend WithEvents optFilterMissingTablesTarget As System.Windows.Forms.RadioButton
     Friend WithEvents optFilterMissingTablesSource As System.Windows.Forms.RadioButton

@@ -34,11 +34,11 @@ Partial Public Class frmDBComparison
         Me.chkFieldLength = New Infragistics.Win.UltraWinEditors.UltraCheckEditor
         Me.chkTableName = New Infragistics.Win.UltraWinEditors.UltraCheckEditor
         Me.GroupBox3 = New System.Windows.Forms.GroupBox
-        Me.optFilterAcutalTextLength = New System.Windows.Forms.RadioButton
+        Me.optFilterActualTextLength = New System.Windows.Forms.RadioButton
         Me.optFilterMismatchIsIdentity = New System.Windows.Forms.RadioButton
         Me.optFilterMismatchFieldDescription = New System.Windows.Forms.RadioButton
         Me.optFilterMismatchRecordCount = New System.Windows.Forms.RadioButton
-        Me.optFilterAcutalText = New System.Windows.Forms.RadioButton
+        Me.optFilterActualText = New System.Windows.Forms.RadioButton
         Me.optFilterMissingTables = New System.Windows.Forms.RadioButton
         Me.optFilterMismatchDataType = New System.Windows.Forms.RadioButton
         Me.optFilterMissingTablesTarget = New System.Windows.Forms.RadioButton
@@ -47,7 +47,7 @@ Partial Public Class frmDBComparison
         Me.optFilterMismatchLength = New System.Windows.Forms.RadioButton
         Me.optFilterMissingTablesSource = New System.Windows.Forms.RadioButton
         Me.optFilterNotMatched = New System.Windows.Forms.RadioButton
-        Me.optFitlerFullMatched = New System.Windows.Forms.RadioButton
+        Me.optFilterFullMatched = New System.Windows.Forms.RadioButton
         Me.Label1 = New System.Windows.Forms.Label
         Me.Label2 = New System.Windows.Forms.Label
         Me.Label3 = New System.Windows.Forms.Label
@@ -72,13 +72,13 @@ Partial Public Class frmDBComparison
         Me.TabPageScript = New System.Windows.Forms.TabPage
         Me.txtEmbedLine = New System.Windows.Forms.TextBox
         Me.lblEmbedLine = New System.Windows.Forms.Label
-        Me.chkSeperateScriptEachColumn = New System.Windows.Forms.CheckBox
+        Me.chkSeparateScriptEachColumn = New System.Windows.Forms.CheckBox
         Me.chkVerifyBeforeCreatingObject = New System.Windows.Forms.CheckBox
         Me.btnGenerateScript = New System.Windows.Forms.Button
-        Me.TextBox1 = New System.Windows.Forms.TextBox
+        Me.txtScript = New System.Windows.Forms.TextBox
         Me.btnLoadComparison = New System.Windows.Forms.Button
         Me.btnSaveComparison = New System.Windows.Forms.Button
-        Me.blnExport = New System.Windows.Forms.Button
+        Me.btnExport = New System.Windows.Forms.Button
         Me.lblSQLServerName2 = New System.Windows.Forms.Label
         Me.txtPassword2 = New System.Windows.Forms.TextBox
         Me.lblPassword2 = New System.Windows.Forms.Label
@@ -86,7 +86,7 @@ Partial Public Class frmDBComparison
         Me.lblUserName2 = New System.Windows.Forms.Label
         Me.SaveFileDialog = New System.Windows.Forms.SaveFileDialog
         Me.gbxSource = New System.Windows.Forms.GroupBox
-        Me.Button1 = New System.Windows.Forms.Button
+        Me.btnConnectionManager = New System.Windows.Forms.Button
         Me.cboDatabaseName1 = New Infragistics.Win.UltraWinGrid.UltraCombo
         Me.cboSQLServerName1 = New Infragistics.Win.UltraWinGrid.UltraCombo
         Me.gbxTarget = New System.Windows.Forms.GroupBox
@@ -97,7 +97,7 @@ Partial Public Class frmDBComparison
         Me.lblSourceDB = New Infragistics.Win.Misc.UltraLabel
         Me.lblTargetDB = New Infragistics.Win.Misc.UltraLabel
         Me.btnCompare = New System.Windows.Forms.Button
-        Me.StatusStripPercetage = New System.Windows.Forms.StatusStrip
+        Me.StatusStripPercentage = New System.Windows.Forms.StatusStrip
         Me.StatusLabel = New System.Windows.Forms.ToolStripStatusLabel
         Me.pbrStatus = New System.Windows.Forms.ToolStripProgressBar
         Me.tsslblPercentage = New System.Windows.Forms.ToolStripStatusLabel
@@ -130,7 +130,7 @@ Partial Public Class frmDBComparison
         CType(Me.cboSQLServerName2, System.ComponentModel.ISupportInitialize).BeginInit()
         CType(Me.cboDB1, System.ComponentModel.ISupportInitialize).BeginInit()
         CType(Me.cboDB2, System.ComponentModel.ISupportInitialize).BeginInit()
-        Me.StatusStripPercetage.SuspendLayout()
+        Me.StatusStripPercentage.SuspendLayout()
         Me.SuspendLayout()
         '
         'lblUserName1
@@ -373,11 +373,11 @@ Partial Public Class frmDBComparison
         '
         'GroupBox3
         '
-        Me.GroupBox3.Controls.Add(Me.optFilterAcutalTextLength)
+        Me.GroupBox3.Controls.Add(Me.optFilterActualTextLength)
         Me.GroupBox3.Controls.Add(Me.optFilterMismatchIsIdentity)
         Me.GroupBox3.Controls.Add(Me.optFilterMismatchFieldDescription)
         Me.GroupBox3.Controls.Add(Me.optFilterMismatchRecordCount)
-        Me.GroupBox3.Controls.Add(Me.optFilterAcutalText)
+        Me.GroupBox3.Controls.Add(Me.optFilterActualText)
         Me.GroupBox3.Controls.Add(Me.optFilterMissingTables)
         Me.GroupBox3.Controls.Add(Me.optFilterMismatchDataType)
         Me.GroupBox3.Controls.Add(Me.optFilterMissingTablesTarget)
@@ -386,7 +386,7 @@ Partial Public Class frmDBComparison
         Me.GroupBox3.Controls.Add(Me.optFilterMismatchLength)
         Me.GroupBox3.Controls.Add(Me.optFilterMissingTablesSource)
         Me.GroupBox3.Controls.Add(Me.optFilterNotMatched)
-        Me.GroupBox3.Controls.Add(Me.optFitlerFullMatched)
+        Me.GroupBox3.Controls.Add(Me.optFilterFullMatched)
         Me.GroupBox3.Controls.Add(Me.Label1)
         Me.GroupBox3.Controls.Add(Me.Label2)
         Me.GroupBox3.Controls.Add(Me.Label3)
@@ -397,16 +397,16 @@ Partial Public Class frmDBComparison
         Me.GroupBox3.TabStop = False
         Me.GroupBox3.Text = "Filters"
         '
-        'optFilterAcutalTextLength
+        'optFilterActualTextLength
         '
-        Me.optFilterAcutalTextLength.AutoSize = True
-        Me.optFilterAcutalTextLength.Enabled = False
-        Me.optFilterAcutalTextLength.Location = New System.Drawing.Point(232, 72)
-        Me.optFilterAcutalTextLength.Name = "optFilterAcutalTextLength"
-        Me.optFilterAcutalTextLength.Size = New System.Drawing.Size(136, 17)
-        Me.optFilterAcutalTextLength.TabIndex = 20
-        Me.optFilterAcutalTextLength.Text = "Mismatch Script Length"
-        Me.optFilterAcutalTextLength.UseVisualStyleBackColor = True
+        Me.optFilterActualTextLength.AutoSize = True
+        Me.optFilterActualTextLength.Enabled = False
+        Me.optFilterActualTextLength.Location = New System.Drawing.Point(232, 72)
+        Me.optFilterActualTextLength.Name = "optFilterActualTextLength"
+        Me.optFilterActualTextLength.Size = New System.Drawing.Size(136, 17)
+        Me.optFilterActualTextLength.TabIndex = 20
+        Me.optFilterActualTextLength.Text = "Mismatch Script Length"
+        Me.optFilterActualTextLength.UseVisualStyleBackColor = True
         '
         'optFilterMismatchIsIdentity
         '
@@ -441,16 +441,16 @@ Partial Public Class frmDBComparison
         Me.optFilterMismatchRecordCount.Text = "Mismatch Record Count"
         Me.optFilterMismatchRecordCount.UseVisualStyleBackColor = True
         '
-        'optFilterAcutalText
+        'optFilterActualText
         '
-        Me.optFilterAcutalText.AutoSize = True
-        Me.optFilterAcutalText.Enabled = False
-        Me.optFilterAcutalText.Location = New System.Drawing.Point(232, 52)
-        Me.optFilterAcutalText.Name = "optFilterAcutalText"
-        Me.optFilterAcutalText.Size = New System.Drawing.Size(100, 17)
-        Me.optFilterAcutalText.TabIndex = 6
-        Me.optFilterAcutalText.Text = "Mismatch Script"
-        Me.optFilterAcutalText.UseVisualStyleBackColor = True
+        Me.optFilterActualText.AutoSize = True
+        Me.optFilterActualText.Enabled = False
+        Me.optFilterActualText.Location = New System.Drawing.Point(232, 52)
+        Me.optFilterActualText.Name = "optFilterActualText"
+        Me.optFilterActualText.Size = New System.Drawing.Size(100, 17)
+        Me.optFilterActualText.TabIndex = 6
+        Me.optFilterActualText.Text = "Mismatch Script"
+        Me.optFilterActualText.UseVisualStyleBackColor = True
         '
         'optFilterMissingTables
         '
@@ -537,15 +537,15 @@ Partial Public Class frmDBComparison
         Me.optFilterNotMatched.Text = "Not Matched"
         Me.optFilterNotMatched.UseVisualStyleBackColor = True
         '
-        'optFitlerFullMatched
+        'optFilterFullMatched
         '
-        Me.optFitlerFullMatched.AutoSize = True
-        Me.optFitlerFullMatched.Location = New System.Drawing.Point(16, 52)
-        Me.optFitlerFullMatched.Name = "optFitlerFullMatched"
-        Me.optFitlerFullMatched.Size = New System.Drawing.Size(86, 17)
-        Me.optFitlerFullMatched.TabIndex = 2
-        Me.optFitlerFullMatched.Text = "Full Matched"
-        Me.optFitlerFullMatched.UseVisualStyleBackColor = True
+        Me.optFilterFullMatched.AutoSize = True
+        Me.optFilterFullMatched.Location = New System.Drawing.Point(16, 52)
+        Me.optFilterFullMatched.Name = "optFilterFullMatched"
+        Me.optFilterFullMatched.Size = New System.Drawing.Size(86, 17)
+        Me.optFilterFullMatched.TabIndex = 2
+        Me.optFilterFullMatched.Text = "Full Matched"
+        Me.optFilterFullMatched.UseVisualStyleBackColor = True
         '
         'Label1
         '
@@ -763,10 +763,10 @@ Partial Public Class frmDBComparison
         Me.TabPageScript.Controls.Add(Me.lblScriptPrefix)
         Me.TabPageScript.Controls.Add(Me.txtEmbedLine)
         Me.TabPageScript.Controls.Add(Me.lblEmbedLine)
-        Me.TabPageScript.Controls.Add(Me.chkSeperateScriptEachColumn)
+        Me.TabPageScript.Controls.Add(Me.chkSeparateScriptEachColumn)
         Me.TabPageScript.Controls.Add(Me.chkVerifyBeforeCreatingObject)
         Me.TabPageScript.Controls.Add(Me.btnGenerateScript)
-        Me.TabPageScript.Controls.Add(Me.TextBox1)
+        Me.TabPageScript.Controls.Add(Me.txtScript)
         Me.TabPageScript.Location = New System.Drawing.Point(4, 25)
         Me.TabPageScript.Name = "TabPageScript"
         Me.TabPageScript.Padding = New System.Windows.Forms.Padding(3)
@@ -791,15 +791,15 @@ Partial Public Class frmDBComparison
         Me.lblEmbedLine.TabIndex = 30
         Me.lblEmbedLine.Text = "Embed this line between every script"
         '
-        'chkSeperateScriptEachColumn
+        'chkSeparateScriptEachColumn
         '
-        Me.chkSeperateScriptEachColumn.AutoSize = True
-        Me.chkSeperateScriptEachColumn.Location = New System.Drawing.Point(276, 12)
-        Me.chkSeperateScriptEachColumn.Name = "chkSeperateScriptEachColumn"
-        Me.chkSeperateScriptEachColumn.Size = New System.Drawing.Size(195, 17)
-        Me.chkSeperateScriptEachColumn.TabIndex = 29
-        Me.chkSeperateScriptEachColumn.Text = "Seperate script line for each column"
-        Me.chkSeperateScriptEachColumn.UseVisualStyleBackColor = True
+        Me.chkSeparateScriptEachColumn.AutoSize = True
+        Me.chkSeparateScriptEachColumn.Location = New System.Drawing.Point(276, 12)
+        Me.chkSeparateScriptEachColumn.Name = "chkSeparateScriptEachColumn"
+        Me.chkSeparateScriptEachColumn.Size = New System.Drawing.Size(195, 17)
+        Me.chkSeparateScriptEachColumn.TabIndex = 29
+        Me.chkSeparateScriptEachColumn.Text = "Seperate script line for each column"
+        Me.chkSeparateScriptEachColumn.UseVisualStyleBackColor = True
         '
         'chkVerifyBeforeCreatingObject
         '
@@ -821,17 +821,17 @@ Partial Public Class frmDBComparison
         Me.ToolTip1.SetToolTip(Me.btnGenerateScript, "Generates script for target database based on source database")
         Me.btnGenerateScript.UseVisualStyleBackColor = True
         '
-        'TextBox1
+        'txtScript
         '
-        Me.TextBox1.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom) _
+        Me.txtScript.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom) _
                     Or System.Windows.Forms.AnchorStyles.Left) _
                     Or System.Windows.Forms.AnchorStyles.Right, System.Windows.Forms.AnchorStyles)
-        Me.TextBox1.Location = New System.Drawing.Point(8, 66)
-        Me.TextBox1.Multiline = True
-        Me.TextBox1.Name = "TextBox1"
-        Me.TextBox1.ScrollBars = System.Windows.Forms.ScrollBars.Both
-        Me.TextBox1.Size = New System.Drawing.Size(1000, 382)
-        Me.TextBox1.TabIndex = 26
+        Me.txtScript.Location = New System.Drawing.Point(8, 66)
+        Me.txtScript.Multiline = True
+        Me.txtScript.Name = "txtScript"
+        Me.txtScript.ScrollBars = System.Windows.Forms.ScrollBars.Both
+        Me.txtScript.Size = New System.Drawing.Size(1000, 382)
+        Me.txtScript.TabIndex = 26
         '
         'btnLoadComparison
         '
@@ -851,14 +851,14 @@ Partial Public Class frmDBComparison
         Me.btnSaveComparison.Text = "&Save Results"
         Me.btnSaveComparison.UseVisualStyleBackColor = True
         '
-        'blnExport
+        'btnExport
         '
-        Me.blnExport.Location = New System.Drawing.Point(844, 8)
-        Me.blnExport.Name = "blnExport"
-        Me.blnExport.Size = New System.Drawing.Size(88, 24)
-        Me.blnExport.TabIndex = 0
-        Me.blnExport.Text = "Export to Excel"
-        Me.blnExport.UseVisualStyleBackColor = True
+        Me.btnExport.Location = New System.Drawing.Point(844, 8)
+        Me.btnExport.Name = "btnExport"
+        Me.btnExport.Size = New System.Drawing.Size(88, 24)
+        Me.btnExport.TabIndex = 0
+        Me.btnExport.Text = "Export to Excel"
+        Me.btnExport.UseVisualStyleBackColor = True
         '
         'lblSQLServerName2
         '
@@ -904,7 +904,7 @@ Partial Public Class frmDBComparison
         '
         'gbxSource
         '
-        Me.gbxSource.Controls.Add(Me.Button1)
+        Me.gbxSource.Controls.Add(Me.btnConnectionManager)
         Me.gbxSource.Controls.Add(Me.cboDatabaseName1)
         Me.gbxSource.Controls.Add(Me.cboSQLServerName1)
         Me.gbxSource.Controls.Add(Me.lblSQLServerName1)
@@ -920,14 +920,14 @@ Partial Public Class frmDBComparison
         Me.gbxSource.TabStop = False
         Me.gbxSource.Text = "Source DB"
         '
-        'Button1
+        'btnConnectionManager
         '
-        Me.Button1.Location = New System.Drawing.Point(332, 16)
-        Me.Button1.Name = "Button1"
-        Me.Button1.Size = New System.Drawing.Size(36, 24)
-        Me.Button1.TabIndex = 8
-        Me.Button1.Text = "..."
-        Me.Button1.UseVisualStyleBackColor = True
+        Me.btnConnectionManager.Location = New System.Drawing.Point(332, 16)
+        Me.btnConnectionManager.Name = "btnConnectionManager"
+        Me.btnConnectionManager.Size = New System.Drawing.Size(36, 24)
+        Me.btnConnectionManager.TabIndex = 8
+        Me.btnConnectionManager.Text = "..."
+        Me.btnConnectionManager.UseVisualStyleBackColor = True
         '
         'cboDatabaseName1
         '
@@ -1031,14 +1031,14 @@ Partial Public Class frmDBComparison
         Me.btnCompare.Text = "&Compare"
         Me.btnCompare.UseVisualStyleBackColor = True
         '
-        'StatusStripPercetage
+        'StatusStripPercentage
         '
-        Me.StatusStripPercetage.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.StatusLabel, Me.pbrStatus, Me.tsslblPercentage})
-        Me.StatusStripPercetage.Location = New System.Drawing.Point(0, 588)
-        Me.StatusStripPercetage.Name = "StatusStripPercetage"
-        Me.StatusStripPercetage.Size = New System.Drawing.Size(1028, 22)
-        Me.StatusStripPercetage.TabIndex = 23
-        Me.StatusStripPercetage.Text = "10"
+        Me.StatusStripPercentage.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.StatusLabel, Me.pbrStatus, Me.tsslblPercentage})
+        Me.StatusStripPercentage.Location = New System.Drawing.Point(0, 588)
+        Me.StatusStripPercentage.Name = "StatusStripPercentage"
+        Me.StatusStripPercentage.Size = New System.Drawing.Size(1028, 22)
+        Me.StatusStripPercentage.TabIndex = 23
+        Me.StatusStripPercentage.Text = "10"
         '
         'StatusLabel
         '
@@ -1115,12 +1115,12 @@ Partial Public Class frmDBComparison
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.ClientSize = New System.Drawing.Size(1028, 610)
-        Me.Controls.Add(Me.StatusStripPercetage)
+        Me.Controls.Add(Me.StatusStripPercentage)
         Me.Controls.Add(Me.btnSaveComparison)
         Me.Controls.Add(Me.btnCompare)
         Me.Controls.Add(Me.btnLoadComparison)
         Me.Controls.Add(Me.lblTargetDB)
-        Me.Controls.Add(Me.blnExport)
+        Me.Controls.Add(Me.btnExport)
         Me.Controls.Add(Me.cboDB1)
         Me.Controls.Add(Me.cboDB2)
         Me.Controls.Add(Me.gbxTarget)
@@ -1159,8 +1159,8 @@ Partial Public Class frmDBComparison
         CType(Me.cboSQLServerName2, System.ComponentModel.ISupportInitialize).EndInit()
         CType(Me.cboDB1, System.ComponentModel.ISupportInitialize).EndInit()
         CType(Me.cboDB2, System.ComponentModel.ISupportInitialize).EndInit()
-        Me.StatusStripPercetage.ResumeLayout(False)
-        Me.StatusStripPercetage.PerformLayout()
+        Me.StatusStripPercentage.ResumeLayout(False)
+        Me.StatusStripPercentage.PerformLayout()
         Me.ResumeLayout(False)
         Me.PerformLayout()
 

@@ -265,7 +265,7 @@ Partial Public Class frmDBComparison
             ' place the result in a data table.
             Dim strDBObjectFieldName1 As String = COLUMN_NAME_TABLENAME
             Dim strDBObjectFieldName2 As String = COLUMN_NAME_TABLENAME
-            Dim fDBOjbectsNotFinished As Boolean = True
+            Dim fDBObjectsNotFinished As Boolean = True
             Dim lngIndexDBObject1 As Integer = 0
             Dim lngIndexDBObject2 As Integer = 0
             Dim lngIndexDBObjectResult As Integer = 0
@@ -311,11 +311,11 @@ Partial Public Class frmDBComparison
 
             dtResult = dsDBObjects.Tables(strDBObjectsForComparisonTableName)
             ' Two empty lists give no rows at all.
-            fDBOjbectsNotFinished = dsDBObjects.Tables(strDBObjectsTableName1).Rows.Count + dsDBObjects.Tables(strDBObjectsTableName2).Rows.Count > 0
+            fDBObjectsNotFinished = dsDBObjects.Tables(strDBObjectsTableName1).Rows.Count + dsDBObjects.Tables(strDBObjectsTableName2).Rows.Count > 0
 
             ' Merges the two sorted name lists into one row per name. For example, source [a, c]
             ' and target [b, c] give three rows: (a, empty), (empty, b), (c, c).
-            While fDBOjbectsNotFinished
+            While fDBObjectsNotFinished
                 With dsDBObjects
 
                     ' create a new data row
@@ -380,7 +380,7 @@ Partial Public Class frmDBComparison
                     ' The loop ends only when both indexes are past their last row.
                     If lngIndexDBObject1 > (.Tables(strDBObjectsTableName1).Rows.Count - 1) AndAlso _
                         lngIndexDBObject2 > (.Tables(strDBObjectsTableName2).Rows.Count - 1) Then
-                        fDBOjbectsNotFinished = False
+                        fDBObjectsNotFinished = False
                     End If
 
                 End With
@@ -426,10 +426,10 @@ Partial Public Class frmDBComparison
                 optFilterMismatchRecordCount.Enabled = (chkRecordCount.Checked AndAlso chkRecordCount.Enabled)
 
             ElseIf sender Is chkActualText Then
-                optFilterAcutalText.Enabled = (chkActualText.Checked AndAlso chkActualText.Enabled)
+                optFilterActualText.Enabled = (chkActualText.Checked AndAlso chkActualText.Enabled)
 
             ElseIf sender Is chkActualTextLength Then
-                optFilterAcutalTextLength.Enabled = (chkActualTextLength.Checked AndAlso chkActualTextLength.Enabled)
+                optFilterActualTextLength.Enabled = (chkActualTextLength.Checked AndAlso chkActualTextLength.Enabled)
 
             ElseIf sender Is chkFieldName Then
                 chkFieldDescription.Enabled = (chkFieldName.Checked AndAlso chkFieldName.Enabled)
@@ -485,7 +485,7 @@ Partial Public Class frmDBComparison
     ''' Runs after either box validates. An empty start becomes 0 and an empty length becomes 500;
     ''' text that is not empty is left as typed.
     ''' </summary>
-    Private Sub txtActualTextComparisonStart_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtActualTextComparisonStart.Validated, txtActualTextComparisonLength.Validated
+    Private Sub txtActualTextComparison_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtActualTextComparisonStart.Validated, txtActualTextComparisonLength.Validated
         If txtActualTextComparisonStart.Text = String.Empty Then
             txtActualTextComparisonStart.Text = "0"
         End If
@@ -497,7 +497,7 @@ Partial Public Class frmDBComparison
     End Sub
 
 
-    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
+    Private Sub btnConnectionManager_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnConnectionManager.Click
         ' Modal, so this form waits until the connections manager is closed. The manager opens on
         ' the connections saved from this form and hands back those it saved.
         SaveSetting()
@@ -557,7 +557,7 @@ Partial Public Class frmDBComparison
         End Try
     End Sub
 
-    Private Sub FilterChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles optFilterAcutalText.CheckedChanged, optFilterAcutalTextLength.CheckedChanged, optFilterMismatchIsIdentity.CheckedChanged, optFilterMismatchLength.CheckedChanged, optFilterMismatchDataType.CheckedChanged, optFilterMismatchFieldDescription.CheckedChanged, optFilterMismatchIsNull.CheckedChanged, optFilterNotMatched.CheckedChanged, optFilterMissingTables.CheckedChanged, optFilterMismatchRecordCount.CheckedChanged, optNoFilter.CheckedChanged, optFitlerFullMatched.CheckedChanged, optFilterMissingTablesSource.CheckedChanged, optFilterMissingTablesTarget.CheckedChanged
+    Private Sub FilterChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles optFilterActualText.CheckedChanged, optFilterActualTextLength.CheckedChanged, optFilterMismatchIsIdentity.CheckedChanged, optFilterMismatchLength.CheckedChanged, optFilterMismatchDataType.CheckedChanged, optFilterMismatchFieldDescription.CheckedChanged, optFilterMismatchIsNull.CheckedChanged, optFilterNotMatched.CheckedChanged, optFilterMissingTables.CheckedChanged, optFilterMismatchRecordCount.CheckedChanged, optNoFilter.CheckedChanged, optFilterFullMatched.CheckedChanged, optFilterMissingTablesSource.CheckedChanged, optFilterMissingTablesTarget.CheckedChanged
         ' A radio button group raises CheckedChanged for the button being cleared and for the one
         ' being set. Ignoring the cleared one means the prompt appears once per choice.
         If TypeOf sender Is RadioButton Then

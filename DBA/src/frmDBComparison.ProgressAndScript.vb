@@ -51,7 +51,7 @@ Partial Public Class frmDBComparison
             objScripts.ScriptPrefix = Me.txtScriptPrefix.Text
             objScripts.ScriptPostfix = Me.txtScriptPostfix.Text
             ' Procedure texts are read from the source database, as the source boxes name it now.
-            Me.TextBox1.Text = objScripts.GenerateScript(Me.chkVerifyBeforeCreatingObject.Checked, GetConnectionString(DB.Source))
+            Me.txtScript.Text = objScripts.GenerateScript(Me.chkVerifyBeforeCreatingObject.Checked, GetConnectionString(DB.Source))
             ' This is reached only when every step above succeeded.
             MessageBox.Show("Script generated successfully", "Operation complete", MessageBoxButtons.OK, MessageBoxIcon.Information)
         Catch ex As Exception

@@ -28,7 +28,7 @@ Partial Public Class frmDBComparison
     Private ObjectTypeStoredProcedureBackColor As Color = Color.Aqua
     Private ObjectTypeTriggerBackColor As Color = Color.Aquamarine
     Private ObjectTypeFunctionBackColor As Color = Color.Azure
-    Private ObjectTypeConstrainBackColor As Color = Color.Beige
+    Private ObjectTypeConstraintBackColor As Color = Color.Beige
     Const PROJECT_NAME As String = "DBA"
 
     Dim dsDBObjects As New DataSet
@@ -96,7 +96,7 @@ Partial Public Class frmDBComparison
     Friend WithEvents chkTableName As Infragistics.Win.UltraWinEditors.UltraCheckEditor
     Friend WithEvents TabPageSetting As System.Windows.Forms.TabPage
     Friend WithEvents chkRecordCount As Infragistics.Win.UltraWinEditors.UltraCheckEditor
-    Friend WithEvents StatusStripPercetage As System.Windows.Forms.StatusStrip
+    Friend WithEvents StatusStripPercentage As System.Windows.Forms.StatusStrip
     Friend WithEvents pbrStatus As System.Windows.Forms.ToolStripProgressBar
     Friend WithEvents chkFieldDescription As Infragistics.Win.UltraWinEditors.UltraCheckEditor
     Friend WithEvents chkActualText As Infragistics.Win.UltraWinEditors.UltraCheckEditor
@@ -115,7 +115,7 @@ Partial Public Class frmDBComparison
     Friend WithEvents tsslblPercentage As System.Windows.Forms.ToolStripStatusLabel
     Friend WithEvents lblLastComparisonTime As System.Windows.Forms.Label
     Friend WithEvents optFilterNotMatched As System.Windows.Forms.RadioButton
-    Friend WithEvents optFilterAcutalText As System.Windows.Forms.RadioButton
+    Friend WithEvents optFilterActualText As System.Windows.Forms.RadioButton
     Friend WithEvents optFilterMismatchRecordCount As System.Windows.Forms.RadioButton
     Friend WithEvents optFilterMismatchFieldDescription As System.Windows.Forms.RadioButton
     Friend WithEvents Label1 As System.Windows.Forms.Label
@@ -124,20 +124,20 @@ Partial Public Class frmDBComparison
     Friend WithEvents chkFieldIsIdentity As Infragistics.Win.UltraWinEditors.UltraCheckEditor
     Friend WithEvents optFilterMismatchIsIdentity As System.Windows.Forms.RadioButton
     Friend WithEvents GroupBox1 As System.Windows.Forms.GroupBox
-    Friend WithEvents optFilterAcutalTextLength As System.Windows.Forms.RadioButton
+    Friend WithEvents optFilterActualTextLength As System.Windows.Forms.RadioButton
     Friend WithEvents chkActualTextLength As Infragistics.Win.UltraWinEditors.UltraCheckEditor
-    Friend WithEvents Button1 As System.Windows.Forms.Button
+    Friend WithEvents btnConnectionManager As System.Windows.Forms.Button
     Friend WithEvents btnLoadComparison As System.Windows.Forms.Button
     Friend WithEvents btnSaveComparison As System.Windows.Forms.Button
     Friend WithEvents SaveFileDialog1 As System.Windows.Forms.SaveFileDialog
     Friend WithEvents OpenFileDialog1 As System.Windows.Forms.OpenFileDialog
-    Friend WithEvents TextBox1 As System.Windows.Forms.TextBox
+    Friend WithEvents txtScript As System.Windows.Forms.TextBox
     Friend WithEvents TabPageScript As System.Windows.Forms.TabPage
     Friend WithEvents btnGenerateScript As System.Windows.Forms.Button
     Friend WithEvents ToolTip1 As System.Windows.Forms.ToolTip
     Friend WithEvents StatusLabel As System.Windows.Forms.ToolStripStatusLabel
     Friend WithEvents chkVerifyBeforeCreatingObject As System.Windows.Forms.CheckBox
-    Friend WithEvents chkSeperateScriptEachColumn As System.Windows.Forms.CheckBox
+    Friend WithEvents chkSeparateScriptEachColumn As System.Windows.Forms.CheckBox
     Friend WithEvents txtEmbedLine As System.Windows.Forms.TextBox
     Friend WithEvents lblEmbedLine As System.Windows.Forms.Label
     Friend WithEvents txtScriptPostfix As System.Windows.Forms.TextBox

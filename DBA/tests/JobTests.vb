@@ -53,7 +53,7 @@ Public Class ConnectionManagerTests
     Public Sub DotsButtonOpensOnTheFormsConnectionsAndHandsBackTheSavedOnes()
         Using frm As frmDBComparison = OpenComparison()
             Dim strShown As String = Nothing
-            Answering(Sub() frm.Button1.PerformClick(),
+            Answering(Sub() frm.btnConnectionManager.PerformClick(),
                       Sub(frmManager)
                           Dim frmConnections As Connections_Manager_Form = CType(frmManager, Connections_Manager_Form)
                           strShown = frmConnections.txtDatabaseName1.Text
@@ -196,7 +196,7 @@ Public Class ComparisonTests
             Answering(Sub() frm.optFilterMismatchDataType.Checked = True, Accept)
             Assert.Equal({"balance"}, frm.grdDBObjects.Rows.Select(Function(R) R.Cells("1Column1").Text))
 
-            Answering(Sub() frm.optFitlerFullMatched.Checked = True, Accept)
+            Answering(Sub() frm.optFilterFullMatched.Checked = True, Accept)
             Dim intFullMatched As Integer = frm.grdDBObjects.Rows.Count
             Assert.Contains(frm.grdDBObjects.Rows, Function(R) R.Cells("1Column1").Text = "city")
             Answering(Sub() frm.optFilterNotMatched.Checked = True, Accept)
@@ -259,7 +259,7 @@ Public Class ResultTests
         Using frm As frmDBComparison = OpenComparison()
             Compare(frm)
             frm.SaveFileDialog.FileName = strFile
-            Answering(Sub() frm.blnExport.PerformClick(), Accept)
+            Answering(Sub() frm.btnExport.PerformClick(), Accept)
 
             Dim xmlSheet As New XmlDocument
             xmlSheet.Load(strFile)
@@ -281,9 +281,9 @@ Public Class ResultTests
             frm.TabControl.SelectedTab = frm.TabPageScript
 
             Assert.Equal({"Script generated successfully"}, Answering(Sub() frm.btnGenerateScript.PerformClick(), Accept))
-            Assert.Contains("-- change" & vbLf & "ALTER TABLE [customers]  ADD [notes] text NULLGO", frm.TextBox1.Text)
-            Assert.Contains("IF NOT EXISTS (SELECT * FROM dbo.sysobjects WHERE id = OBJECT_ID(N'[only_in_source]')", frm.TextBox1.Text)
-            Assert.Contains("DROP PROCEDURE clear_orders", frm.TextBox1.Text)
+            Assert.Contains("-- change" & vbLf & "ALTER TABLE [customers]  ADD [notes] text NULLGO", frm.txtScript.Text)
+            Assert.Contains("IF NOT EXISTS (SELECT * FROM dbo.sysobjects WHERE id = OBJECT_ID(N'[only_in_source]')", frm.txtScript.Text)
+            Assert.Contains("DROP PROCEDURE clear_orders", frm.txtScript.Text)
         End Using
     End Sub
 
