@@ -165,7 +165,7 @@ namespace Library
                 string strObjectTypes = string.Empty;
                 string strFieldNames = string.Empty;
                 string strFromClause = string.Empty;
-                string strOredrByName = string.Empty;
+                string strOrderByName = string.Empty;
                 string strSQLCommand = string.Empty;
                 bool blnUserTable=false;
 
@@ -227,7 +227,7 @@ namespace Library
                     {
                         strFromClause += " sysobjects T ";
                     }
-                    strOredrByName += " T.[Name],";
+                    strOrderByName += " T.[Name],";
                 }
 
                 if (ShowActualText)
@@ -250,7 +250,7 @@ namespace Library
                         strFromClause += " Left Outer Join sysColumns C On T.Id = C.Id ";
                     }
                     
-                    strOredrByName += " C.[Name],";
+                    strOrderByName += " C.[Name],";
                 }
 
                 if (ShowFieldType)
@@ -345,8 +345,8 @@ namespace Library
                 if (strFieldNames.Length > 0)
                     strFieldNames = strFieldNames.Substring(0, strFieldNames.Length - 1);
 
-                if (strOredrByName.Length > 0)
-                    strOredrByName = strOredrByName.Substring(0, strOredrByName.Length - 1);
+                if (strOrderByName.Length > 0)
+                    strOrderByName = strOrderByName.Substring(0, strOrderByName.Length - 1);
 
 
                 // Create command based on options
@@ -356,7 +356,7 @@ namespace Library
                                         + strFieldNames
                                         + " From "
                                         + strFromClause
-                                        +" "+ strObjectTypes + " Order By " + strOredrByName;
+                                        +" "+ strObjectTypes + " Order By " + strOrderByName;
 
                 }
                 else
@@ -463,7 +463,7 @@ namespace Library
                 {
                     DataRow drComparisonData = dtComparison.NewRow();
 
-                    DataRow drFistDBDataRow = null;
+                    DataRow drFirstDBDataRow = null;
                     DataRow drSecondDBDataRow = null;
 
                     // Take a row from each database
@@ -478,40 +478,40 @@ namespace Library
                         {
                             blnFirstRecord = true;
                             blnSecondRecord = false;
-                            drFistDBDataRow = dsDBObjects.Tables[strTable1].Rows[intFirstIndex];
+                            drFirstDBDataRow = dsDBObjects.Tables[strTable1].Rows[intFirstIndex];
                         }
                         else
                         {
                             // Take a row from the first database
-                            drFistDBDataRow = dsDBObjects.Tables[strTable1].Rows[intFirstIndex];
+                            drFirstDBDataRow = dsDBObjects.Tables[strTable1].Rows[intFirstIndex];
 
                             // Take a row from the second database
                             drSecondDBDataRow = dsDBObjects.Tables[strTable2].Rows[intSecondIndex];
 
-                            if ((drFistDBDataRow[FirstDBColumnNameTable].ToString().ToLower()
+                            if ((drFirstDBDataRow[FirstDBColumnNameTable].ToString().ToLower()
                                     == drSecondDBDataRow[SecondDBColumnNameTable].ToString().ToLower())
-                                && drFistDBDataRow[FirstDBColumnNameColumn].ToString().ToLower()
+                                && drFirstDBDataRow[FirstDBColumnNameColumn].ToString().ToLower()
                                         == drSecondDBDataRow[SecondDBColumnNameColumn].ToString().ToLower())
                             {
                                 blnFirstRecord = true;
                                 blnSecondRecord = true;
                             }
                             else
-                                if (drFistDBDataRow[FirstDBColumnNameTable].ToString().ToLower()
+                                if (drFirstDBDataRow[FirstDBColumnNameTable].ToString().ToLower()
                                         .CompareTo(drSecondDBDataRow[SecondDBColumnNameTable].ToString().ToLower()) < 0)
                                 {
                                     blnFirstRecord = true;
                                     blnSecondRecord = false;
                                 }
                                 else
-                                    if (drFistDBDataRow[FirstDBColumnNameTable].ToString().ToLower()
+                                    if (drFirstDBDataRow[FirstDBColumnNameTable].ToString().ToLower()
                                             .CompareTo(drSecondDBDataRow[SecondDBColumnNameTable].ToString().ToLower()) > 0)
                                     {
                                         blnFirstRecord = false;
                                         blnSecondRecord = true;
                                     }
                                     else
-                                        if (drFistDBDataRow[FirstDBColumnNameColumn].ToString().ToLower()
+                                        if (drFirstDBDataRow[FirstDBColumnNameColumn].ToString().ToLower()
                                                 .CompareTo(drSecondDBDataRow[SecondDBColumnNameColumn].ToString().ToLower()) < 0)
                                         {
                                             blnFirstRecord = true;
@@ -531,26 +531,26 @@ namespace Library
                     {
                         for (int j = 0; j < FirstDBColumnNames.Count; j++)
                             if (dsDBObjects.Tables[strTable1].Columns.Contains(FirstDBColumnNames[j].ToString()))
-                                drComparisonData[FirstDBColumnNames[j].ToString()] = drFistDBDataRow[FirstDBColumnNames[j].ToString()];
+                                drComparisonData[FirstDBColumnNames[j].ToString()] = drFirstDBDataRow[FirstDBColumnNames[j].ToString()];
 
                         if (dsDBObjects.Tables[strTable1].Columns.Contains(FirstDBColumnNameRecordCount))
                             drComparisonData[FirstDBColumnNameRecordCount] =
                                     Database.GetRecordCount(
-                                        drFistDBDataRow[FirstDBColumnNameTable].ToString(),
-                                        "1" + drFistDBDataRow[FirstDBColumnNameTable].ToString() + "1",
+                                        drFirstDBDataRow[FirstDBColumnNameTable].ToString(),
+                                        "1" + drFirstDBDataRow[FirstDBColumnNameTable].ToString() + "1",
                                         objFirstDBConnectionString);
 
                         if (dsDBObjects.Tables[strTable1].Columns.Contains(FirstDBColumnNameText))
                             drComparisonData[FirstDBColumnNameText] =
                                     Database.GetActualText(
-                                        drFistDBDataRow["1ObjectID1"].ToString(),
+                                        drFirstDBDataRow["1ObjectID1"].ToString(),
                                         objFirstDBConnectionString);
 
                         if (dsDBObjects.Tables[strTable1].Columns.Contains(FirstDBColumnNameTextLength))
                             if (dsDBObjects.Tables[strTable1].Columns.Contains(FirstDBColumnNameText))
                                 drComparisonData[FirstDBColumnNameTextLength] = drComparisonData[FirstDBColumnNameText].ToString().Length;
                             else
-                                drComparisonData[FirstDBColumnNameTextLength] = Database.GetActualText(drFistDBDataRow["1ObjectID1"].ToString(), objFirstDBConnectionString).ToString().Length;
+                                drComparisonData[FirstDBColumnNameTextLength] = Database.GetActualText(drFirstDBDataRow["1ObjectID1"].ToString(), objFirstDBConnectionString).ToString().Length;
 
                         intFirstIndex++;
                         intCurrentTaskNo++;

@@ -28,7 +28,7 @@ namespace Library
             set { _EmbedLineBetweenScripts = value; }
         }
 
-        private string GetScriptSeperator()
+        private string GetScriptSeparator()
         {
             if (!string.IsNullOrEmpty(EmbedLineBetweenScripts))
                 return ScriptPostfix + System.Environment.NewLine + EmbedLineBetweenScripts.ToString() + System.Environment.NewLine;
@@ -128,7 +128,7 @@ namespace Library
                             {
                                 strScript = strScript + "IF EXISTS (SELECT * FROM dbo.sysobjects WHERE id = OBJECT_ID(N'[" + _DBObjects.Rows[inti][FirstDBColumnNameTable].ToString() + "]') AND OBJECTPROPERTY(id, N'IsProcedure') = 1) " +
                                     "DROP PROCEDURE " + _DBObjects.Rows[inti][FirstDBColumnNameTable].ToString();
-                                strScript += GetScriptSeperator();
+                                strScript += GetScriptSeparator();
                                 strScript += ScriptPrefix;
 
                                 // Get the Actual Text 
@@ -199,7 +199,7 @@ namespace Library
                                                 _DBObjects.Rows[inti][FirstDBColumnNameColumn].ToString()
                                                 +"]=0 WHERE [" + _DBObjects.Rows[inti][FirstDBColumnNameColumn].ToString()
                                                 + "] IS NULL"
-                                                + GetScriptSeperator()
+                                                + GetScriptSeparator()
                                                 + strScript;
                                 strScript += " NOT NULL";
                             }
@@ -226,11 +226,11 @@ namespace Library
                             strScript += ")";
 
                             if (!bolColumnAdded)
-                                _script = _script + strScript + GetScriptSeperator(); 
+                                _script = _script + strScript + GetScriptSeparator(); 
                         }
                         else if (strPreviousObjectType == "P" && strScript != ScriptPrefix)
                         {
-                            _script = _script + strScript + GetScriptSeperator();
+                            _script = _script + strScript + GetScriptSeparator();
                         }
                         strScript = ScriptPrefix;
                     }
