@@ -268,7 +268,6 @@ Partial Public Class frmDBComparison
             Dim fDBObjectsNotFinished As Boolean = True
             Dim lngIndexDBObject1 As Integer = 0
             Dim lngIndexDBObject2 As Integer = 0
-            Dim lngIndexDBObjectResult As Integer = 0
             Dim fFieldIndex1IsSmaller As Boolean
             Dim fFieldIndex2IsSmaller As Boolean
             Dim drDBObject1 As DataRow = Nothing

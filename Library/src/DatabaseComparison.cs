@@ -524,7 +524,6 @@ namespace Library
                                         }
                         }
 
-                    Database objDatabase = new Database();
 
                     // Fill the comparison table
                     if (blnFirstRecord)
@@ -537,20 +536,20 @@ namespace Library
                             drComparisonData[FirstDBColumnNameRecordCount] =
                                     Database.GetRecordCount(
                                         drFirstDBDataRow[FirstDBColumnNameTable].ToString(),
-                                        "1" + drFirstDBDataRow[FirstDBColumnNameTable].ToString() + "1",
+                                        FIRST_DB_COLUMN_PREFIX + drFirstDBDataRow[FirstDBColumnNameTable].ToString() + FIRST_DB_COLUMN_POSTFIX,
                                         objFirstDBConnectionString);
 
                         if (dsDBObjects.Tables[strTable1].Columns.Contains(FirstDBColumnNameText))
                             drComparisonData[FirstDBColumnNameText] =
                                     Database.GetActualText(
-                                        drFirstDBDataRow["1ObjectID1"].ToString(),
+                                        drFirstDBDataRow[FirstDBColumnNameObjectID].ToString(),
                                         objFirstDBConnectionString);
 
                         if (dsDBObjects.Tables[strTable1].Columns.Contains(FirstDBColumnNameTextLength))
                             if (dsDBObjects.Tables[strTable1].Columns.Contains(FirstDBColumnNameText))
                                 drComparisonData[FirstDBColumnNameTextLength] = drComparisonData[FirstDBColumnNameText].ToString().Length;
                             else
-                                drComparisonData[FirstDBColumnNameTextLength] = Database.GetActualText(drFirstDBDataRow["1ObjectID1"].ToString(), objFirstDBConnectionString).ToString().Length;
+                                drComparisonData[FirstDBColumnNameTextLength] = Database.GetActualText(drFirstDBDataRow[FirstDBColumnNameObjectID].ToString(), objFirstDBConnectionString).Length;
 
                         intFirstIndex++;
                         intCurrentTaskNo++;
@@ -567,13 +566,13 @@ namespace Library
                             drComparisonData[SecondDBColumnNameRecordCount] =
                                     Database.GetRecordCount(
                                         drSecondDBDataRow[SecondDBColumnNameTable].ToString(),
-                                        SECOND_DB_TABLE_PREFIX + drSecondDBDataRow[SecondDBColumnNameTable].ToString() + "2",
+                                        SECOND_DB_TABLE_PREFIX + drSecondDBDataRow[SecondDBColumnNameTable].ToString() + SECOND_DB_TABLE_POSTFIX,
                                         objSecondDBConnectionString);
 
                         if (dsDBObjects.Tables[strTable2].Columns.Contains(SecondDBColumnNameText))
                             drComparisonData[SecondDBColumnNameText] =
                                     Database.GetActualText(
-                                        drSecondDBDataRow["2ObjectID2"].ToString(),
+                                        drSecondDBDataRow[SecondDBColumnNameObjectID].ToString(),
                                         objSecondDBConnectionString);
 
                         if (dsDBObjects.Tables[strTable2].Columns.Contains(SecondDBColumnNameTextLength))
@@ -581,7 +580,7 @@ namespace Library
                                 drComparisonData[SecondDBColumnNameTextLength] = drComparisonData[SecondDBColumnNameText].ToString().Length;
                             else
                                 drComparisonData[SecondDBColumnNameTextLength] =
-                                    Database.GetActualText(drSecondDBDataRow["2ObjectID2"].ToString(), objSecondDBConnectionString).ToString().Length;
+                                    Database.GetActualText(drSecondDBDataRow[SecondDBColumnNameObjectID].ToString(), objSecondDBConnectionString).Length;
 
                             
                         intSecondIndex++;

@@ -31,7 +31,7 @@ namespace Library
         private string GetScriptSeparator()
         {
             if (!string.IsNullOrEmpty(EmbedLineBetweenScripts))
-                return ScriptPostfix + System.Environment.NewLine + EmbedLineBetweenScripts.ToString() + System.Environment.NewLine;
+                return ScriptPostfix + System.Environment.NewLine + EmbedLineBetweenScripts + System.Environment.NewLine;
             else
                 return ScriptPostfix +System.Environment.NewLine;
         }
@@ -59,12 +59,11 @@ namespace Library
         {
             try
             {
-                string SecondDBColumnNameObjectID, FirstDBColumnNameObjectID, FirstDBColumnNameTable,
-                        SecondDBColumnNameTable, FirstDBColumnNameObjectType, SecondDBColumnNameObjectType,
+                string FirstDBColumnNameTable, SecondDBColumnNameTable, FirstDBColumnNameObjectType,
                         FirstDBColumnNameColumn, SecondDBColumnNameColumn, FirstDBColumnNameColumnType,
                         SecondDBColumnNameColumnType, FirstDBColumnNameLength, SecondDBColumnNameLength,
-                        FirstDBColumnNamePrecision, SecondDBColumnNamePrecision, FirstDBColumnNameScale,
-                        SecondDBColumnNameScale, FirstDBColumnNameIsNullable, SecondDBColumnNameIsNullable,
+                        FirstDBColumnNamePrecision, FirstDBColumnNameScale,
+                        FirstDBColumnNameIsNullable, SecondDBColumnNameIsNullable,
                         FirstDBColumnNameIsIdentity, SecondDBColumnNameIsIdentity;
 
                 string strPreviousObjectName = string.Empty, strPreviousObjectType = string.Empty;
@@ -74,13 +73,9 @@ namespace Library
                 bool bolColumnAdded = false;
                 string strScript = string.Empty;
 
-                DatabaseComparison objDCMP = new DatabaseComparison();
-                FirstDBColumnNameObjectID = "1ObjectID1";
-                SecondDBColumnNameObjectID = "2ObjectID2";
                 FirstDBColumnNameTable = "1Table1";
                 SecondDBColumnNameTable = "2Table2";
                 FirstDBColumnNameObjectType = "1ObjectType1";
-                SecondDBColumnNameObjectType = "2ObjectType2";
                 FirstDBColumnNameColumn = "1Column1";
                 SecondDBColumnNameColumn = "2Column2";
                 FirstDBColumnNameColumnType = "1Type1";
@@ -88,9 +83,7 @@ namespace Library
                 FirstDBColumnNameLength = "1Length1";
                 SecondDBColumnNameLength = "2Length2";
                 FirstDBColumnNamePrecision = "1Precision1";
-                SecondDBColumnNamePrecision = "2Precision2";
                 FirstDBColumnNameScale = "1Scale1";
-                SecondDBColumnNameScale = "2Scale2";
                 FirstDBColumnNameIsNullable = "1IsNullable1";
                 SecondDBColumnNameIsNullable = "2IsNullable2";
                 FirstDBColumnNameIsIdentity = "1IsIdentity1";
