@@ -64,7 +64,7 @@ Partial Public Class frmDBComparison
     Dim datLastComparisonTime As TimeSpan
 
 
-#Region "Windows Designe generated code"
+#Region "Windows Designer generated code"
     ''' <summary>
     ''' Field initializers such as dsDBObjects and objDBComparison run before this body, but every
     ''' designer control stays Nothing until InitializeComponent returns. Any setup that touches

@@ -205,7 +205,7 @@ namespace Library
                 if (strObjectTypes.Trim() != string.Empty)
                     strObjectTypes = " Where "+ strObjectTypes.Substring(0,strObjectTypes.Length-3);
 
-                // Create select cloumn names
+                // Create select column names
                 if (ShowObjectName)
                 {
                     if (blnUserTable)
@@ -433,16 +433,16 @@ namespace Library
                 string SecondDBColumnNameDescription = strSecond_DB_Column_Prefix + "Description" + strSecond_DB_Column_Postfix;
 
 
-                // Creating comparison datatabkle
+                // Creating comparison datatable
                 DataTable dtComparison = new DataTable(strComparisonTableName);
   
-                // Mathcing expression to find mismatches based among server names, tables and columns
+                // Matching expression to find mismatches based among server names, tables and columns
                 string strMatchingColumns = string.Empty;
                 bool blnFirstRecord;
                 bool blnSecondRecord;
 
 
-                // Create Matchins database cppies
+                // Create matching database copies
                 for (int i = 0; i < dsDBObjects.Tables[strTable1].Columns.Count; i++)
                     dtComparison.Columns.Add(dsDBObjects.Tables[strTable1].Columns[i].ToString());
                 
