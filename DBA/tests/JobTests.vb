@@ -270,10 +270,12 @@ Public Class ResultTests
         End Using
     End Sub
 
-    <Fact>
-    Public Sub GenerateScriptWritesTheChangesForTheTarget()
+    <Theory>
+    <InlineData(True)>
+    <InlineData(False)>
+    Public Sub GenerateScriptWritesTheChangesForTheTarget(ByVal blnActualText As Boolean)
         Using frm As frmDBComparison = OpenComparison()
-            frm.chkActualText.Checked = True
+            frm.chkActualText.Checked = blnActualText
             Compare(frm)
             frm.txtScriptPrefix.Text = "-- change" & vbLf
             frm.txtScriptPostfix.Text = "GO"
@@ -283,7 +285,7 @@ Public Class ResultTests
             Assert.Equal({"Script generated successfully"}, Answering(Sub() frm.btnGenerateScript.PerformClick(), Accept))
             Assert.Contains("-- change" & vbLf & "ALTER TABLE [customers]  ADD [notes] text NULLGO", frm.txtScript.Text)
             Assert.Contains("IF NOT EXISTS (SELECT * FROM dbo.sysobjects WHERE id = OBJECT_ID(N'[only_in_source]')", frm.txtScript.Text)
-            Assert.Contains("DROP PROCEDURE clear_orders", frm.txtScript.Text)
+            Assert.Contains("DROP PROCEDURE clear_ordersGO" & Environment.NewLine & "-- change" & vbLf & "CREATE OR REPLACE PROCEDURE public.clear_orders()", frm.txtScript.Text)
         End Using
     End Sub
 

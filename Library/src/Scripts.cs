@@ -117,7 +117,9 @@ namespace Library
                         } 
                         else if (_DBObjects.Rows[inti][FirstDBColumnNameObjectType].ToString() == "P")
                         {
-                            if (_DBObjects.Rows[inti][DatabaseComparison.FirstDBColumnNameObjectActualText].ToString() != _DBObjects.Rows[inti][DatabaseComparison.SecondDBColumnNameObjectActualText].ToString())
+                            // Without the texts in the comparison a procedure is scripted as a changed one
+                            if (!_DBObjects.Columns.Contains(DatabaseComparison.FirstDBColumnNameObjectActualText) ||
+                                _DBObjects.Rows[inti][DatabaseComparison.FirstDBColumnNameObjectActualText].ToString() != _DBObjects.Rows[inti][DatabaseComparison.SecondDBColumnNameObjectActualText].ToString())
                             {
                                 strScript = strScript + "IF EXISTS (SELECT * FROM dbo.sysobjects WHERE id = OBJECT_ID(N'[" + _DBObjects.Rows[inti][FirstDBColumnNameTable].ToString() + "]') AND OBJECTPROPERTY(id, N'IsProcedure') = 1) " +
                                     "DROP PROCEDURE " + _DBObjects.Rows[inti][FirstDBColumnNameTable].ToString();
